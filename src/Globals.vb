@@ -500,4 +500,25 @@ Module Globals
     ''' </summary>
     Public MyArray(NumYagis - 1) As ArrayEl
 
+    ''' <summary>
+    ''' Symbol types of the element library: LoadCurArray and CreateWireArray test 1 (integer) and 2
+    ''' (real); 0 is a literal that is never evaluated.
+    ''' </summary>
+    Enum TokenType
+        vsint = 1
+        vsreal = 2
+    End Enum
+
+    Enum TokType
+        ToNumeric = 1
+        ToLengthVal = 2
+    End Enum
+
+    ''' <summary>
+    ''' NecType values whose output layout the parsers test by number.
+    ''' </summary>
+    Enum UNITYEHF
+        FractalEyehf = 2
+    End Enum
+
 End Module

@@ -18,7 +18,7 @@ Public Class YPTForm
         Dim PatPtsW#(180, 360)
         Dim ElevAng% = 30, Pres%
         Dim StepS%, LossT#, PowerB#, TARatio#
-        Dim MyHorizon#, MyRange As PRange, MyFRange As FRange
+        Dim MyHorizon# = 0, MyRange As PRange, MyFRange As FRange
         Dim Azim%, Elev%, SAzim#
 
         Cursor = Cursors.WaitCursor

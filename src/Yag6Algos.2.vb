@@ -265,14 +265,14 @@ Partial Module Yag6Algos
                         Select Case .NumOptParams
                             Case 1
                                 scratch = S2S10P(Yagin.Elem(n).P1)
-                                outstr = "SY " & elelabel(n) & "P1 = " & scratch & vbTab & "' " & .Param(1).Name
+                                outstr = "SY " & elelabel(n) & "P1 = " & scratch & vbTab & "' " & .Param(0).Name
                                 Printcr(1, outstr)
                             Case 2
                                 scratch = S2S10P(Yagin.Elem(n).P1)
-                                outstr = "SY " & elelabel(n) & "P1 = " & scratch & vbTab & "' " & .Param(1).Name
+                                outstr = "SY " & elelabel(n) & "P1 = " & scratch & vbTab & "' " & .Param(0).Name
                                 Printcr(1, outstr)
                                 scratch = S2S10P(Yagin.Elem(n).P2)
-                                outstr = "SY " & elelabel(n) & "P2 = " & scratch & vbTab & "' " & .Param(2).Name
+                                outstr = "SY " & elelabel(n) & "P2 = " & scratch & vbTab & "' " & .Param(1).Name
                                 Printcr(1, outstr)
                         End Select
                         ' Marks the symbols used as wire end coordinates. Only these get SY

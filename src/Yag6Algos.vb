@@ -27,7 +27,7 @@ Partial Module Yag6Algos
         End Try
 
         'imeediately see if it is right file
-        If rline.Length < 16 OrElse rline.Substring(0, 6) <> "MELRATRA" Then
+        If rline.Length < 16 OrElse rline.Substring(0, 8) <> "MELRATRA" Then
             MsgBox("Not a YAGICAD file try again. ", 0 + 16)
             FileClose(1)
             Exit Sub
@@ -35,7 +35,7 @@ Partial Module Yag6Algos
         End If
 
         'Now we test for file version 
-        Dim myversion As String = rline.Substring(15, 1)
+        Dim myversion As String = rline.Substring(17, 1)
         ' Any character other than "5" or "6" selects the oldest layout.
         Select Case myversion
             Case "5"

@@ -1,0 +1,4 @@
+' SHELL: stands until the issue that asks for Scaler replaces it.
+Public Class Scaler
+    Inherits Form
+End Class

@@ -1,0 +1,31 @@
+Public Class FileTests
+    <Fact>
+    Public Sub SavedDesignOpensWithAllItsFields()
+        ThreeElement(3)
+        With MyArray(CurAElidx).AYagi
+            .MATCHT = "GAMMA" : .MLENGTH = 0.3 : .MSPACE = 0.05 : .MDIAM = 0.006 : .MCAP = 22.5 : .ZREQ = 50
+            .Elem(2).EMaterial = 1
+        End With
+        Dim f = TempFile("roundtrip.YC6")
+        SaveFile(f)
+        Dim saved As Yagi = Yagi
+        StartFresh()
+        LoadFile(f)
+        With MyArray(CurAElidx).AYagi
+            Assert.Equal(3, .Noel)
+            Assert.Equal(144.0F, .FREQ)
+            Assert.Equal("Three element", .Title)
+            For i As Integer = 0 To 2
+                Assert.Equal(saved.Elem(i).ELength, .Elem(i).ELength)
+                Assert.Equal(saved.Elem(i).EPosn, .Elem(i).EPosn)
+                Assert.Equal(saved.Elem(i).EType, .Elem(i).EType)
+                Assert.Equal(saved.Elem(i).EMaterial, .Elem(i).EMaterial)
+                Assert.Equal(saved.Elem(i).Edrv, .Elem(i).Edrv)
+                Assert.Equal(saved.Elem(i).P1, .Elem(i).P1, 5)
+            Next
+            Assert.Equal("GAMMA", .MATCHT)
+            Assert.Equal(0.3F, .MLENGTH)
+            Assert.Equal(22.5F, .MCAP)
+        End With
+    End Sub
+End Class

@@ -1,0 +1,59 @@
+''' <summary>
+''' Starts the program's state as Yagicad6's Load does, and builds the 3-element 144 MHz design
+''' that the tests share.
+''' </summary>
+Module TestHelpers
+    Public ReadOnly Property Yagi As Yagi
+        Get
+            Return MyArray(CurAElidx).AYagi
+        End Get
+    End Property
+
+    Public Sub StartFresh()
+        Dim nfi = Globalization.CultureInfo.CurrentCulture.NumberFormat
+        mydecimal = nfi.NumberDecimalSeparator
+        myseparator = nfi.NumberGroupSeparator
+        myminus = nfi.NegativeSign
+        myplus = nfi.PositiveSign
+        ' The test host is the running program here, so the program folder is its folder: the files
+        ' that the build puts beside YagiCAD.exe go there too.
+        Dim built As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c)
+        Dim progdir As String = Windows.Forms.Application.StartupPath
+        For Each f In {"yagicad6.lib", "nec2++.exe", "yagicad.gen"}
+            If built <> progdir And File.Exists(Path.Combine(built, f)) Then File.Copy(Path.Combine(built, f), Path.Combine(progdir, f), True)
+        Next
+        Directory.SetCurrentDirectory(progdir)
+        initializeme()
+    End Sub
+
+    ''' <summary>
+    ''' Reflector, driven element of type drvtype, director; aluminium elements.
+    ''' </summary>
+    Public Sub ThreeElement(Optional ByVal drvtype As Integer = 0)
+        StartFresh()
+        With MyArray(CurAElidx).AYagi
+            .FREQ = 144.0
+            .Title = "Three element"
+            .Noel = 3
+            For i As Integer = 0 To 2
+                .Elem(i).EDiam = 0.01
+                .Elem(i).EMaterial = 2
+                .Elem(i).ESegs = 21
+                .Elem(i).EType = 0
+                .Elem(i).Edrv = 0
+            Next
+            .Elem(0).ELength = 1.04 : .Elem(0).EPosn = 0
+            .Elem(1).ELength = 0.98 : .Elem(1).EPosn = 0.42 : .Elem(1).Edrv = 1
+            .Elem(2).ELength = 0.93 : .Elem(2).EPosn = 0.85
+            If drvtype <> 0 Then
+                .Elem(1).EType = drvtype
+                .Elem(1).P1 = CSng(POptVal(drvtype, 1) * SoL / .FREQ)
+            End If
+            .TotNumSegs = NumSegs()
+        End With
+    End Sub
+
+    Public Function TempFile(ByVal name As String) As String
+        Return Path.Combine(Path.GetTempPath(), "yagicad_" & name)
+    End Function
+End Module
