@@ -131,7 +131,7 @@ Public Class YPTForm
                     AvgP(Irx, Iry) = 10 ^ (D2C(sarr(4)) / 10) 'Gain
                     Sline = LineInput(1)
                 Loop
-                AvGain = NecAvgGain(AvgP, 0, 0, 1, 1, 181, 361)
+                AvGain = NecAvgGain(AvgP, 0, 0, StepS, StepS, 180 \ StepS + 1, 360 \ StepS + 1)
                 ' Only points on the step grid are weighted, matching the grid filled in PatPtsW.
                 For Irx = 0 To 180 Step StepS
                     For Iry = 0 To 360 Step StepS
@@ -140,7 +140,7 @@ Public Class YPTForm
                 Next Irx
                 ' The weighted average divided by the plain average gives the gain-weighted
                 ' pattern temperature in K.
-                PTemp = NecAvgGain(AvgP, 0, 0, 1, 1, 181, 361) / AvGain
+                PTemp = NecAvgGain(AvgP, 0, 0, StepS, StepS, 180 \ StepS + 1, 360 \ StepS + 1) / AvGain
                 ' An average gain below 1 counts as loss, e.g. AvGain 0.9 gives 29 K.
                 LTemp = -290 * (AvGain - 1)
                 TARatio = PTemp + LTemp

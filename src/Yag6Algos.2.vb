@@ -2,8 +2,8 @@ Imports System.Math
 Partial Module Yag6Algos
     ''' <summary>
     ''' Writes a plain NEC deck: header comments, GW cards from each element's evaluated symbols,
-    ''' GE, optional EK, loss cards, driven-element control cards, then FR/RP chosen by RunType, and
-    ''' EN. An empty efile writes nothing.
+    ''' GE, optional EK, loss cards (none for RunType 6, the lossless average gain), driven-element
+    ''' control cards, then FR/RP chosen by RunType, and EN. An empty efile writes nothing.
     ''' </summary>
     Public Sub exportnec(ByVal efile As String, ByVal Yagin As Yagi, ByVal RunType As Integer, ByVal myf As FRange, ByVal myp As PRange)
         Dim outstr As String = ""
@@ -100,7 +100,7 @@ Partial Module Yag6Algos
                         Next
                     End If
 
-                    If Yagin.Elem(n).EMaterial <> 0 Then
+                    If Yagin.Elem(n).EMaterial <> 0 And RunType <> 6 Then
                         For m = 0 To LocalElement.NumLossCards - 1
                             BuildCard(LocalElement.Symbols, LocalElement.LossCard(m))
                             LoutData(lastload) = LocalElement.LossCard(m).CardImage

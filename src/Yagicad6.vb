@@ -788,11 +788,11 @@ Partial Friend Class Yagicad6
                         toprint = toprint & "     Arm Diameter " + Format(int2ext(.MDIAM), "0.0###") & "   Spacing  " + Format(int2ext(.MSPACE), "0.0###") & vbCrLf
                         toprint = toprint & "     Arm Length " + Format(int2ext(.MLENGTH), "#0.0##") & "   Required Cap C1(pF) " + Format(.MCAP, "####0.0") & vbCrLf
                         toprint = toprint & "     Required Cap C2(pF) " + Format(.MCAP2, "####0.0") & "  Matching Impedance  " & .ZREQ & vbCrLf
-                    Case "LMATCH"
+                    Case "IND"
                         toprint = toprint & "     L Match Parameters   " + vbCrLf
                         toprint = toprint & "     Required Inductance (uH) " + Format(.MCAP, "####0.0###") & vbCrLf
                         toprint = toprint & "     Matching Impedance  " & .ZREQ & vbCrLf
-                    Case "CMATCH"
+                    Case "CAP"
                         toprint = toprint & "     C Match Parameters   " + vbCrLf
                         toprint = toprint & "     Required Capacitance (pF) " + Format(.MCAP, "####0.0###") & vbCrLf
                         toprint = toprint & "     Matching Impedance  " & .ZREQ & vbCrLf

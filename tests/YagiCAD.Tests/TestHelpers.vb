@@ -2,6 +2,8 @@
 ''' Starts the program's state as Yagicad6's Load does, and builds the 3-element 144 MHz design
 ''' that the tests share.
 ''' </summary>
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Module TestHelpers
     Public ReadOnly Property Yagi As Yagi
         Get
@@ -51,6 +53,61 @@ Module TestHelpers
             End If
             .TotNumSegs = NumSegs()
         End With
+    End Sub
+
+    ''' <summary>
+    ''' Runs a job and answers each modal dialog it opens with answer (message boxes are closed);
+    ''' returns the message boxes' texts.
+    ''' </summary>
+    Public Function Driving(ByVal job As Action, Optional ByVal answer As Action(Of Form) = Nothing) As List(Of String)
+        Dim said As New List(Of String)
+        Dim answered As New List(Of Form)
+        Dim t As New Windows.Forms.Timer With {.Interval = 100}
+        ' One dialog a tick, the topmost; one answered already and still open is closed.
+        AddHandler t.Tick, Sub()
+                               Dim f = Windows.Forms.Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal And x.Visible)
+                               If f Is Nothing Then Exit Sub
+                               Dim msg = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                               If msg IsNot Nothing Then said.Add(msg.GetValue(f))
+                               If msg IsNot Nothing Or answer Is Nothing Or answered.Contains(f) Then
+                                   f.Close()
+                               Else
+                                   answered.Add(f)
+                                   answer(f)
+                               End If
+                           End Sub
+        t.Start()
+        Try
+            job()
+        Finally
+            t.Stop()
+        End Try
+        Return said
+    End Function
+
+    ''' <summary>
+    ''' The index-th control of type T on a form, its panels included.
+    ''' </summary>
+    Public Function Find(Of T As Control)(ByVal parent As Control, Optional ByVal index As Integer = 0) As T
+        Return All(Of T)(parent)(index)
+    End Function
+
+    Public Function All(Of T As Control)(ByVal parent As Control) As List(Of T)
+        Dim found As New List(Of T)
+        For Each c As Control In parent.Controls
+            If TypeOf c Is T Then found.Add(c)
+            found.AddRange(All(Of T)(c))
+        Next
+        Return found
+    End Function
+
+    ''' <summary>
+    ''' Clicks the button once the answer has returned, so that a dialog the click opens is answered
+    ''' on a later tick.
+    ''' </summary>
+    Public Sub Click(ByVal f As Form, ByVal text As String)
+        Dim b = All(Of Button)(f).First(Function(x) x.Text = text)
+        f.BeginInvoke(New Action(AddressOf b.PerformClick))
     End Sub
 
     Public Function TempFile(ByVal name As String) As String
