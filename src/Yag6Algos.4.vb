@@ -3,6 +3,110 @@ Imports YagiCAD.Globals
 
 Partial Module Yag6Algos
 
+    ''' <summary>
+    ''' The match network of yagin at zs MHz: turns the antenna impedance znecr + j znecj into the
+    ''' impedance zyr + j zyj that the line sees.
+    ''' </summary>
+    Public Sub MatchNetwork(ByVal yagin As Yagi, ByVal zs As Single, ByVal znecr As Single, ByVal znecj As Single, ByRef zyr As Single, ByRef zyj As Single)
+        Dim xc As Single
+        Dim bc As Single
+        Select Case yagin.MATCHT
+
+            Case "TEE"
+                ' With zs in MHz and MLENGTH in metres, zs / 299.7925 is one over the
+                ' wavelength, so this is Z0 times tan of the stub's electrical length. For
+                ' example, 144 MHz, MLENGTH 0.2 and ZO 300 give tan(0.604), which is 0.69,
+                ' so xc is about 207 ohms.
+                xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
+                ' With zs in MHz and MCAP in pF, this is the capacitor reactance 1/(2 pi f
+                ' C). For example, 144 MHz and 20 pF give about 55.3 ohms.
+                bc = 1000000 / (2 * Math.PI * zs * yagin.MCAP)
+                'series tl and capacitor
+
+                zyr = RealZp(0, 2 * xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
+                zyj = ImZp(0, 2 * xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
+                zyj -= bc * 2
+
+            Case "FOLDED"
+                xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
+                bc = 1000000 / (2 * Math.PI * zs * yagin.MCAP)
+                'series tl and capacitor
+
+                zyr = RealZp(0, xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
+                zyj = ImZp(0, xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
+                zyj -= bc
+                ' FOLDED doubles the combined impedance after the capacitor is subtracted.
+                zyr *= 2.0F
+                zyj *= 2.0F
+
+            Case "GAMMA"
+                xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
+                bc = 1000000 / (2 * Math.PI * zs * yagin.MCAP)
+                'series tl and capacitor
+
+                zyr = RealZp(0, xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
+                zyj = ImZp(0, xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
+                zyj -= bc 'adjust for capacitor in series with this
+
+            Case "TEENOC"
+                xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
+                'series tl
+
+                zyr = RealZp(0, 2 * xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
+                zyj = ImZp(0, 2 * xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
+
+            Case "GAMMANOC"
+                xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
+                'series tl
+
+                zyr = RealZp(0, xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
+                zyj = ImZp(0, xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
+
+            Case "OMEGA"
+                xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
+                bc = 1000000 / (2 * Math.PI * zs * yagin.MCAP)
+                Dim bc1 As Single = 1000000 / (2 * Math.PI * zs * yagin.MCAP2)
+                'series tl and capacitors
+                xc = -bc1 * xc / (xc - bc1)
+                '*******************************************************************************
+                'end implementation of new omega structure parallel combination of capacitors
+                '*******************************************************************************
+
+
+                zyr = RealZp(0, xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
+                zyj = ImZp(0, xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
+                zyj -= bc 'adjust for capacitor in series with this
+
+            Case "IND"
+                xc = 2 * Math.PI * zs * yagin.MCAP
+                ' This combines shunt reactance xc in parallel with the feed impedance:
+                ' Z*jX/(R+j(Y+X)). Here MCAP is used as an inductance, which gives ohms
+                ' with MHz and uH. With R = 0 and Y = -X the divisor is zero.
+                zyr = ((xc * znecr * (znecj + xc)) - (znecr * xc * znecj)) / (znecr * znecr + (znecj + xc) * (znecj + xc))
+                zyj = ((znecr * znecr * xc) + (xc * znecj * (znecj + xc))) / (znecr * znecr + (znecj + xc) * (znecj + xc))
+
+            Case "CAP"
+                ' The reactance is negative for a capacitor. It uses the same parallel
+                ' combination as the IND case.
+                xc = -1000000 / (2 * Math.PI * zs * yagin.MCAP)
+                zyr = ((xc * znecr * (znecj + xc)) - (znecr * xc * znecj)) / (znecr * znecr + (znecj + xc) * (znecj + xc))
+                zyj = ((znecr * znecr * xc) + (xc * znecj * (znecj + xc))) / (znecr * znecr + (znecj + xc) * (znecj + xc))
+
+            Case "HAIRPIN"
+                'load with L
+                xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
+                zyr = ((xc * znecr * (znecj + xc)) - (znecr * xc * znecj)) / (znecr * znecr + (znecj + xc) * (znecj + xc))
+                zyj = ((znecr * znecr * xc) + (xc * znecj * (znecj + xc))) / (znecr * znecr + (znecj + xc) * (znecj + xc))
+
+            Case "DIRECT"
+                'NO MATCHING
+
+                zyr = znecr
+                zyj = znecj
+
+        End Select
+    End Sub
+
     Public Function getnec2overall(ByVal yagin As Yagi, ByRef mysweep As Sweep) As Boolean
         'Sets up and runs Nec2 if possible and extracts
         'The overall frequency sweep data.
@@ -243,101 +347,7 @@ Partial Module Yag6Algos
                 zyr = znecr
                 zyj = znecj
 
-                Select Case yagin.MATCHT
-
-                    Case "TEE"
-                        ' With zs in MHz and MLENGTH in metres, zs / 299.7925 is one over the
-                        ' wavelength, so this is Z0 times tan of the stub's electrical length. For
-                        ' example, 144 MHz, MLENGTH 0.2 and ZO 300 give tan(0.604), which is 0.69,
-                        ' so xc is about 207 ohms.
-                        xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
-                        ' With zs in MHz and MCAP in pF, this is the capacitor reactance 1/(2 pi f
-                        ' C). For example, 144 MHz and 20 pF give about 55.3 ohms.
-                        bc = 1000000 / (2 * Math.PI * zs * yagin.MCAP)
-                        'series tl and capacitor
-
-                        zyr = RealZp(0, 2 * xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
-                        zyj = ImZp(0, 2 * xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
-                        zyj -= bc * 2
-
-                    Case "FOLDED"
-                        xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
-                        bc = 1000000 / (2 * Math.PI * zs * yagin.MCAP)
-                        'series tl and capacitor
-
-                        zyr = RealZp(0, xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
-                        zyj = ImZp(0, xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
-                        zyj -= bc
-                        ' FOLDED doubles the combined impedance after the capacitor is subtracted.
-                        zyr *= 2.0F
-                        zyj *= 2.0F
-
-                    Case "GAMMA"
-                        xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
-                        bc = 1000000 / (2 * Math.PI * zs * yagin.MCAP)
-                        'series tl and capacitor
-
-                        zyr = RealZp(0, xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
-                        zyj = ImZp(0, xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
-                        zyj -= bc 'adjust for capacitor in series with this
-
-                    Case "TEENOC"
-                        xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
-                        'series tl
-
-                        zyr = RealZp(0, 2 * xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
-                        zyj = ImZp(0, 2 * xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
-
-                    Case "GAMMANOC"
-                        xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
-                        'series tl
-
-                        zyr = RealZp(0, xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
-                        zyj = ImZp(0, xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
-
-                    Case "OMEGA"
-                        xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
-                        bc = 1000000 / (2 * Math.PI * zs * yagin.MCAP)
-                        Dim bc1 As Single = 1000000 / (2 * Math.PI * zs * yagin.MCAP2)
-                        'series tl and capacitors
-                        xc = -bc1 * xc / (xc - bc1)
-                        '*******************************************************************************
-                        'end implementation of new omega structure parallel combination of capacitors
-                        '*******************************************************************************
-
-
-                        zyr = RealZp(0, xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
-                        zyj = ImZp(0, xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
-                        zyj -= bc 'adjust for capacitor in series with this
-
-                    Case "IND"
-                        xc = 2 * Math.PI * zs * yagin.MCAP
-                        ' This combines shunt reactance xc in parallel with the feed impedance:
-                        ' Z*jX/(R+j(Y+X)). Here MCAP is used as an inductance, which gives ohms
-                        ' with MHz and uH. With R = 0 and Y = -X the divisor is zero.
-                        zyr = ((xc * znecr * (znecj + xc)) - (znecr * xc * znecj)) / (znecr * znecr + (znecj + xc) * (znecj + xc))
-                        zyj = ((znecr * znecr * xc) + (xc * znecj * (znecj + xc))) / (znecr * znecr + (znecj + xc) * (znecj + xc))
-
-                    Case "CAP"
-                        ' The reactance is negative for a capacitor. It uses the same parallel
-                        ' combination as the IND case.
-                        xc = -1000000 / (2 * Math.PI * zs * yagin.MCAP)
-                        zyr = ((xc * znecr * (znecj + xc)) - (znecr * xc * znecj)) / (znecr * znecr + (znecj + xc) * (znecj + xc))
-                        zyj = ((znecr * znecr * xc) + (xc * znecj * (znecj + xc))) / (znecr * znecr + (znecj + xc) * (znecj + xc))
-
-                    Case "HAIRPIN"
-                        'load with L
-                        xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
-                        zyr = ((xc * znecr * (znecj + xc)) - (znecr * xc * znecj)) / (znecr * znecr + (znecj + xc) * (znecj + xc))
-                        zyj = ((znecr * znecr * xc) + (xc * znecj * (znecj + xc))) / (znecr * znecr + (znecj + xc) * (znecj + xc))
-
-                    Case "DIRECT"
-                        'NO MATCHING
-
-                        zyr = znecr
-                        zyj = znecj
-
-                End Select
+                MatchNetwork(yagin, zs, znecr, znecj, zyr, zyj)
 
                 refcoh = MyRefCoCalc(zyr, zyj, yagin.ZREQ)
                 ' For example, refcoh 0.2 gives (1.2 / 0.8), a VSWR of 1.5. Single division means
