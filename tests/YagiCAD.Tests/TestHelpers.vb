@@ -56,10 +56,11 @@ Module TestHelpers
     End Sub
 
     ''' <summary>
-    ''' Runs a job and answers each modal dialog it opens with answer (message boxes are closed);
+    ''' Runs a job and answers each modal dialog it opens with answer, and message boxes with the
+    ''' button named reply (else they are closed);
     ''' returns the message boxes' texts.
     ''' </summary>
-    Public Function Driving(ByVal job As Action, Optional ByVal answer As Action(Of Form) = Nothing) As List(Of String)
+    Public Function Driving(ByVal job As Action, Optional ByVal answer As Action(Of Form) = Nothing, Optional ByVal reply As String = Nothing) As List(Of String)
         Dim said As New List(Of String)
         Dim answered As New List(Of Form)
         Dim t As New Windows.Forms.Timer With {.Interval = 100}
@@ -68,7 +69,12 @@ Module TestHelpers
                                Dim f = Windows.Forms.Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal And x.Visible)
                                If f Is Nothing Then Exit Sub
                                Dim msg = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                               If msg IsNot Nothing Then said.Add(msg.GetValue(f))
+                               If msg IsNot Nothing Then
+                                   said.Add(msg.GetValue(f))
+                                   Dim buttons As Button() = f.GetType().GetField("buttons", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+                                   Dim b = buttons.FirstOrDefault(Function(x) x IsNot Nothing AndAlso x.Text.Replace("&", "") = reply)
+                                   If b IsNot Nothing Then b.PerformClick() : Exit Sub
+                               End If
                                If msg IsNot Nothing Or answer Is Nothing Or answered.Contains(f) Then
                                    f.Close()
                                Else
