@@ -22,7 +22,7 @@ Public Class matchme
     Private DiamTB As New NumTB With {.Location = New Point(110, 62), .Width = 80}
     Private SpaceTB As New NumTB With {.Location = New Point(110, 88), .Width = 80}
     Private LengthTB As New NumTB With {.Location = New Point(110, 114), .Width = 80}
-    Private AutoCB As New CheckBox With {.Text = "AutoAdj", .Location = New Point(240, 36), .AutoSize = True}
+    Private AutoCB As New CheckBox With {.Text = "AutoAdj", .Location = New Point(240, 84), .AutoSize = True}
     Private WithEvents CalcBut As New Button With {.Text = "Calculate", .Location = New Point(240, 110)}
     Private WithEvents OKBut As New Button With {.Text = "OK", .Location = New Point(330, 110)}
     Private WithEvents CancelBut As New Button With {.Text = "Cancel", .Location = New Point(420, 110), .DialogResult = DialogResult.Cancel}
