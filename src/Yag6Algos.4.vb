@@ -119,8 +119,6 @@ Partial Module Yag6Algos
 
         Dim zyr As Single, zyj As Single
         Dim zs As Single
-        Dim xc As Single
-        Dim bc As Single
         Dim oneline As String
         Dim babble() As String
         Dim ResLine As Boolean
