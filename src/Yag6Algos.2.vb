@@ -442,7 +442,7 @@ Partial Module Yag6Algos
 
         mysave.InitialDirectory = CurDir()
         mysave.AddExtension = True
-        mysave.DefaultExt = mydefext
+        mysave.DefaultExt = mydefext.Substring(mydefext.LastIndexOf(".") + 1)
         mysave.Title = mytitle
         mysave.ValidateNames = True
         mysave.FileName = ""

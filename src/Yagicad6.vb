@@ -129,8 +129,7 @@ Partial Friend Class Yagicad6
             'GET FILENAME
             myresult = .ShowDialog()
             If myresult = Windows.Forms.DialogResult.OK Then
-                MyArray(CurAElidx).AYagi.MYFILENAME = .FileName
-                LoadFile(MyArray(CurAElidx).AYagi.MYFILENAME)
+                LoadFile(.FileName)
                 markdirty(False)
                 Call LoadItemsDirect()
             Else

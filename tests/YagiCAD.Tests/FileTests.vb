@@ -27,5 +27,20 @@ Public Class FileTests
             Assert.Equal(0.3F, .MLENGTH)
             Assert.Equal(22.5F, .MCAP)
         End With
+        Dim other = TempFile("notadesign.txt")
+        File.WriteAllText(other, "plain text" & vbCrLf)
+        Dim w As New Yagicad6
+        w.Show()
+        LoadFile(f)
+        w.markdirty(False)
+        ' The Open dialog is answered with the text file: it is refused and the name stays.
+        Dim said = Driving(Sub() w.Openmenu.PerformClick(), Sub(d)
+                                                                Find(Of ComboBox)(d, 1).Text = other
+                                                                Click(d, "Open")
+                                                            End Sub)
+        Assert.Equal({"Not a YAGICAD file try again. "}, said)
+        Assert.Equal(f, Yagi.MYFILENAME)
+        w.markdirty(False)
+        w.Close()
     End Sub
 End Class
