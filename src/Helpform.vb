@@ -21,7 +21,7 @@ Public Class Helpform
             "  for gain, front to back, side lobes or overall (genetic optimiser), and Resonate.",
             "Toolbox: Match (matching network), Scale (new frequency), Effective diameter of rectangular,",
             "  L-shaped or folded elements, Boom correction, View Yagi (3D wires), Model Tests (convergence,",
-            "  average gain), Antenna Temperature, Detail Notes, NEC-TIE, Element Library and Options.",
-            "Help: this text and About."})})
+            "  average gain), Antenna Temperature, Detail Notes, NEC-TIE and Options.",
+            "Help: this text, Element Library (the element types and their NEC cards) and About."})})
     End Sub
 End Class

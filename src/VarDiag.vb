@@ -10,10 +10,10 @@ Public Class VarDiag
 
     Public Sub New()
         Text = "Select Evolvers"
-        AutoSize = True
         AutoScroll = True
         Controls.Add(Rows)
         Controls.Add(OKBut)
+        AcceptButton = OKBut
     End Sub
 
     ''' <summary>
@@ -37,6 +37,7 @@ Public Class VarDiag
                 Rows.Controls.Add(New CheckBox With {.Checked = v.P2V, .Enabled = np >= 2})
             Next
         End With
+        ClientSize = Rows.PreferredSize + New Size(0, OKBut.Height)
     End Sub
 
     Private Sub OKBut_Click(sender As Object, e As EventArgs) Handles OKBut.Click

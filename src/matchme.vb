@@ -72,7 +72,7 @@ Public Class matchme
 
     Private Sub OKBut_Click(sender As Object, e As EventArgs) Handles OKBut.Click
         ' Only solved values are kept, so no capacitor that a type divides by is left at 0.
-        If Solved OrElse Calculate() Then DialogResult = DialogResult.OK
+        If Calculate() Then DialogResult = DialogResult.OK
     End Sub
 
     Private Sub CancelBut_Click(sender As Object, e As EventArgs) Handles CancelBut.Click

@@ -24,9 +24,13 @@ Public Class MatchTests
     Public Sub GammaMatchesExactly()
         Matched("GAMMA", Sub(f)
                              Find(Of NumTB)(f, 1).Value = 0.006
+                             Find(Of NumTB)(f, 2).Value = 0.03
+                             All(Of Button)(f).First(Function(b) b.Text = "Calculate").PerformClick()
+                             ' OK solves again with the spacing as it now stands.
                              Find(Of NumTB)(f, 2).Value = 0.04
                          End Sub)
         Assert.Equal("GAMMA", Yagi.MATCHT)
+        Assert.Equal(0.04F, Yagi.MSPACE)
         Assert.True(Yagi.MCAP > 0 And Yagi.MLENGTH > 0 And Yagi.ZO > 0 And Yagi.AP12 > 1)
         Assert.InRange(VSWRAtDesign(), 0.99F, 1.01F)
     End Sub
