@@ -1,5 +1,5 @@
 ''' <summary>
-''' Toolbox > Element Library: a read-only view of CurElemLibrary, the cells above and the selected
+''' Help > Element Library: a read-only view of CurElemLibrary, the cells above and the selected
 ''' cell's wires and cards, each field shown as its formula.
 ''' </summary>
 Public Class ElViewer
