@@ -359,7 +359,7 @@ Partial Module Yag6Algos
     End Sub
     ''' <summary>
     ''' Returns 0 on success, 1 if the run timed out and was killed, 99 if the program file is
-    ''' missing, and the process exit code after an exception.
+    ''' missing, and the exception's HResult if starting or waiting on the program throws.
     ''' </summary>
     Public Function runnec() As Integer
         Dim rv As Integer = 0
@@ -429,7 +429,7 @@ Partial Module Yag6Algos
 
         Catch e As Exception
             MessageBox.Show("Exception : " & e.Message)
-            rv = newProc.ExitCode
+            rv = e.HResult
 
         End Try
 

@@ -417,9 +417,9 @@ Partial Module Yag6Algos
             myline = ""
             Printcr(1, myline)
             ' Every 181 x 361 cell is written, and cells the solver did not report print as 0.00.
-            ' Row i is labelled with elevation i-90.
+            ' Row i is theta, the angle from the zenith, so it is labelled with elevation 90-i.
             For i As Integer = 0 To 180
-                myline = "Azimuth Pattern   Elevation angle = " & FWRJI(i - 90) & " deg"
+                myline = "Azimuth Pattern   Elevation angle = " & FWRJI(90 - i) & " deg"
                 Printcr(1, myline)
                 myline = "Deg    V dB      H dB      Tot dB"
                 Printcr(1, myline)

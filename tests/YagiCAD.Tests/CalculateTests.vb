@@ -17,6 +17,16 @@ Public Class CalculateTests
             Assert.InRange(.REALZ, 5.0F, 60.0F)
             Assert.InRange(.EFF, 90.0F, 100.0F)
         End With
+        ' An engine that cannot be started is reported as an error, not a crash.
+        Dim engine = Path.Combine(Windows.Forms.Application.StartupPath, "nec2++.exe")
+        Process.Start("chmod", "-x " & engine).WaitForExit()
+        Try
+            Dim said = Driving(Sub() nec2bcalc(MyArray(CurAElidx).AYagi))
+            Assert.StartsWith("Exception : ", said(0))
+            Assert.StartsWith("Nec Returned Error no. ", said(1))
+        Finally
+            Process.Start("chmod", "+x " & engine).WaitForExit()
+        End Try
     End Sub
 
     <Fact>
@@ -103,6 +113,7 @@ Public Class CalculateTests
         savefftab(f)
         Dim lines = File.ReadAllLines(f)
         Assert.Equal(181, lines.Count(Function(l) l.StartsWith("Azimuth Pattern")))
+        Assert.EndsWith("=  90 deg", lines.First(Function(l) l.StartsWith("Azimuth Pattern")))
         Dim front = lines.SkipWhile(Function(l) Not l.Contains("Elevation angle =   0")).Skip(2).First
         Assert.InRange(Val(front.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)(3)), 6.0, 10.0)
     End Sub
