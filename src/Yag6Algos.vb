@@ -46,6 +46,7 @@ Partial Module Yag6Algos
                 Filever = 1
         End Select
 
+        Try
         With MyArray(CurAElidx).AYagi
             .RefX = 0.0#
             .RefY = 0.0#
@@ -115,7 +116,7 @@ Partial Module Yag6Algos
                     ' If several elements are flagged driven, the last one sets MyDrvElem here,
                     ' while finddrv returns the first.
                     If .Elem(i).Edrv = 1 Then MyDrvElem = i
-                    If .Elem(i).EType > ETypeMax Then
+                    If .Elem(i).EType >= ETypeMax Then
                         .Elem(i).EType = 0 : .Elem(i).P1 = 0 : .Elem(i).P2 = 0
                     End If
                     ' Type 3 uses P2 to pick a variant: P2 of 0 or 2 stays type 3, 3 becomes type
@@ -216,6 +217,10 @@ Partial Module Yag6Algos
 
             FileClose(1)
         End With
+        Catch e As Exception
+            MsgBox("Problem with file " & e.Message, 0 + 16)
+            FileClose(1)
+        End Try
     End Sub
     ''' <summary>
     ''' Uses file number 1, the same as LoadFile.
@@ -498,7 +503,7 @@ Partial Module Yag6Algos
         Return IRet
     End Function
     Function DeType(Yagin As Yagi) As Integer
-        Return Yagin.Elem(finddrv(MyArray(CurAElidx).AYagi)).EType
+        Return Yagin.Elem(finddrv(Yagin)).EType
     End Function
     Sub delelement(ByVal elnum As Integer)
         If elnum = finddrv(MyArray(CurAElidx).AYagi) Then

@@ -27,6 +27,12 @@ Public Class FileTests
             Assert.Equal(0.3F, .MLENGTH)
             Assert.Equal(22.5F, .MCAP)
         End With
+        ' A design cut short is reported, and the file is closed for the next load.
+        Dim cut = TempFile("cut.YC6")
+        File.WriteAllLines(cut, File.ReadAllLines(f).Take(7))
+        Assert.StartsWith("Problem with file", Driving(Sub() LoadFile(cut)).Single)
+        LoadFile(f)
+        Assert.Equal(3, Yagi.Noel)
         Dim other = TempFile("notadesign.txt")
         File.WriteAllText(other, "plain text" & vbCrLf)
         Dim w As New Yagicad6
