@@ -137,15 +137,17 @@ Public Class OWAform
         Timer1.Enabled = True
         ' Only the first run populates the world. The label becomes Continue only after a run
         ' completes without cancel or error, and later runs breed on from the existing world.
+        ' StartTime is set on each run, so the elapsed times and estimates count from this one.
+        StartTime = Now
         If BeginBut.Text = "Begin" Then
             Result1.Text = " Doing Initial Calculations"
             Result2.Text = " This takes considerable time Please Wait..."
-            ' StartTime is set only on Begin, so after Continue the elapsed times and estimates
-            ' count from the first run.
-            StartTime = Now
             genetics.PopulateWorld()
             If genetics.Cancer Then
                 MsgBox("Something went wrong and this batch went cancerous, if repeated try different values", vbCritical, "YagiCAD")
+                ShowWorking(False)
+                GroupBox1.Enabled = True
+                AbortBut.Enabled = False
                 Exit Sub
             End If
             genetics.Startupflag = True
@@ -224,8 +226,8 @@ Public Class OWAform
                 genetics.BreedEm()
                 If genetics.Cancer Then
                     MsgBox("Something went wrong and this batch went cancerous, if repeated try different values", vbCritical, "YagiCAD")
-                    ' This returns normally, so RunWorkerCompleted sees neither an error nor a
-                    ' cancel and treats the run as finished.
+                    ' RunWorkerCompleted sees Cancer and sets the button back to Begin, so the
+                    ' next run populates a new world.
                     Exit Sub
                 End If
 
@@ -287,6 +289,8 @@ Public Class OWAform
             MessageBox.Show(e.Error.Message)
         ElseIf e.Cancelled Then
             TimeToGo.Text = " Cancelled at " & Now.Subtract(StartTime).TotalMinutes.ToString("###0.##") & " Minutes"
+        ElseIf genetics.Cancer Then
+            BeginBut.Text = "Begin"
         Else
             TimeToGo.Text = "Total Time Elapsed " & Now.Subtract(StartTime).TotalMinutes.ToString("###0.##") & " Minutes"
             BeginBut.Text = "Continue"

@@ -108,6 +108,7 @@ Module genetics
                             .Elem(ElIDX).EPosn = MMutate(.Elem(ElIDX).EPosn, .FREQ, mindist, maxdist)
                         End If
                     End If
+                    mindist = 2 * .Elem(ElIDX).EDiam
                     Select Case POpts(YagiWorld(Idx).Elem(ElIDX).EType)
                         Case 1
                             If CVarProf(ElIDX).P1V Then
@@ -264,7 +265,7 @@ Module genetics
                             If (ASLLVal = 1) And (SLR < ASLTarget) Then SLR = ASLTarget
                             If (FBLVal = 1) And (FB > FBTarget) Then FB = FBTarget
                             If (MSLLVal = 1) And (MaxSL < MSLTarget) Then MaxSL = MSLTarget
-                            If (NSLLVal = 1) And (NSL > NSLTarget) Then NSL = NSLTarget
+                            If (NSLLVal = 1) And (NSL < NSLTarget) Then NSL = NSLTarget
 
                             '------------------------------------------------------------------------------
                             'Add up parameter values
@@ -763,9 +764,9 @@ Module genetics
         Dim temp As Single
         Randomize()
         temp = Rnd()
-        ' Rnd is in [0,1) and CInt rounds to nearest, so the result runs from 0 to Popsize
-        ' inclusive. With Popsize 50, a draw of 0.995 gives 49.75 and returns 50.
-        RandomIndividual = CInt(temp * Popsize)
+        ' Rnd is in [0,1) and Int rounds down, so the result runs from 0 to Popsize - 1. With
+        ' Popsize 50, a draw of 0.995 gives 49.75 and returns 49.
+        RandomIndividual = Int(temp * Popsize)
     End Function
 
     Public Sub SaveTopTen()

@@ -55,6 +55,9 @@ Public Class GeneticTests
     <Fact>
     Public Sub UntickedLengthStaysThroughPopulateWorld()
         Seed()
+        ' A Vee-Parasitic director: its droop may mutate down to twice its diameter.
+        Yagi.Elem(2).EType = 1
+        Yagi.Elem(2).P1 = 0.1
         Driving(Sub() Call New VarDiag().ShowDialog(),
                 Sub(f)
                     Find(Of CheckBox)(f, 0).Checked = False
@@ -67,5 +70,6 @@ Public Class GeneticTests
             Assert.Equal(Yagi.Elem(0).ELength, genetics.YagiWorld(i).Elem(0).ELength)
         Next
         Assert.Contains(Enumerable.Range(1, genetics.WorldSize), Function(i) genetics.YagiWorld(i).Elem(2).ELength <> Yagi.Elem(2).ELength)
+        Assert.Contains(Enumerable.Range(1, genetics.WorldSize), Function(i) genetics.YagiWorld(i).Elem(2).P1 <> Yagi.Elem(2).P1)
     End Sub
 End Class
