@@ -100,48 +100,48 @@ Module Globals
 
 
         Public Sub New(ByVal Yagin As Yagi)
-            Yagin.Elem = New AElement(Maxels) {}
-            Yagin.Noel = 1
-            Yagin.FREQ = 299.79
-            Yagin.Title = "NONE"
-            Yagin.LASTSAV = "NEVER"
-            Yagin.Source = "NONE"
-            Yagin.GAINDB = 0.0
-            Yagin.FBRDB = 0.0
-            Yagin.REALZ = 0.0
-            Yagin.IMAGZ = 0.0
-            Yagin.Comments = "NONE"
-            Yagin.MYFILENAME = "NONE"
+            Me.Elem = New AElement(Maxels) {}
+            Me.Noel = 1
+            Me.FREQ = 299.79
+            Me.Title = "NONE"
+            Me.LASTSAV = "NEVER"
+            Me.Source = "NONE"
+            Me.GAINDB = 0.0
+            Me.FBRDB = 0.0
+            Me.REALZ = 0.0
+            Me.IMAGZ = 0.0
+            Me.Comments = "NONE"
+            Me.MYFILENAME = "NONE"
 
-            Yagin.TotNumSegs = MyOptions.DefESegsOpt
+            Me.TotNumSegs = MyOptions.DefESegsOpt
 
-            Yagin.LastEltype = "NONE"
-            Yagin.EFF = 100.0
-            Yagin.MATCHT = "DIRECT"
-            Yagin.MLENGTH = 0.0
-            Yagin.MSPACE = 0.0
-            Yagin.MDIAM = 0.0
-            Yagin.MCAP = 0.0
-            Yagin.MCAP2 = 0.0
-            Yagin.BOOMDIAM = 0.0
-            Yagin.BCF = 0.0
-            Yagin.ZREQ = 50.0
-            Yagin.SEFDIAM = 0.0
-            Yagin.ZO = 0.0
-            Yagin.AP12 = 0.0
-            Yagin.XIN = 0.0
+            Me.LastEltype = "NONE"
+            Me.EFF = 100.0
+            Me.MATCHT = "DIRECT"
+            Me.MLENGTH = 0.0
+            Me.MSPACE = 0.0
+            Me.MDIAM = 0.0
+            Me.MCAP = 0.0
+            Me.MCAP2 = 0.0
+            Me.BOOMDIAM = 0.0
+            Me.BCF = 0.0
+            Me.ZREQ = 50.0
+            Me.SEFDIAM = 0.0
+            Me.ZO = 0.0
+            Me.AP12 = 0.0
+            Me.XIN = 0.0
 
-            Yagin.Elem(0).ELength = 0.5
-            Yagin.Elem(0).EDiam = 0.001
-            Yagin.Elem(0).EPosn = 0.0
-            Yagin.Elem(0).EType = 0
-            Yagin.Elem(0).EMaterial = 0
-            Yagin.Elem(0).ESegs = MyOptions.DefESegsOpt
-            Yagin.Elem(0).Edrv = 1
-            Yagin.Elem(0).P1 = 0.0
-            Yagin.Elem(0).P2 = 0.0
+            Me.Elem(0).ELength = 0.5
+            Me.Elem(0).EDiam = 0.001
+            Me.Elem(0).EPosn = 0.0
+            Me.Elem(0).EType = 0
+            Me.Elem(0).EMaterial = 0
+            Me.Elem(0).ESegs = MyOptions.DefESegsOpt
+            Me.Elem(0).Edrv = 1
+            Me.Elem(0).P1 = 0.0
+            Me.Elem(0).P2 = 0.0
 
-            Yagin.NumDetails = 0
+            Me.NumDetails = 0
         End Sub
 
     End Structure
@@ -197,7 +197,7 @@ Module Globals
         End Sub
 
         Public Overrides Function ToString() As String
-            Return String.Format("{0}, {1}, {2}, {3}, {4}, {5} ", X1, Y1, Z1, X2, Y2, Z2)
+            Return String.Format("{0}, {1}, {2}, {3}, {4}, {5} ", X1.Value, Y1.Value, Z1.Value, X2.Value, Y2.Value, Z2.Value)
         End Function
 
     End Structure
