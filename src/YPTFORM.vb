@@ -150,6 +150,7 @@ Public Class YPTForm
                 ' MaxG is in dB, so G/T is a difference, e.g. 12 dB and 300 K give about -12.8 dB.
                 G21 = MaxG - 10 * Math.Log10(TotTemp)
             End If
+            Found = False
             While Not EOF(1)
                 Sline = LineInput(1)
                 If Sline.Contains("AVERAGE POWER GAIN") Then 'find directivity data line

@@ -550,12 +550,12 @@ necex:
         mygraph.ShowDialog()
     End Sub
     ''' <summary>
-    ''' Scans indices 0 to nsteps − 1. Because the start value is 0, the result is never below 0.
+    ''' Scans indices 0 to nsteps. Because the start value is 0, the result is never below 0.
     ''' </summary>
     Private Function getmaxG(ByVal swp() As SStruct, ByVal nsteps As Integer) As Single
         Dim x As Integer
         getmaxG = 0
-        For x = 0 To nsteps - 1
+        For x = 0 To nsteps
             If swp(x).G > getmaxG Then getmaxG = swp(x).G
         Next
     End Function
@@ -565,7 +565,7 @@ necex:
     Private Function getminG(ByVal swp() As SStruct, ByVal nsteps As Integer) As Single
         Dim x As Integer
         getminG = 1000
-        For x = 0 To nsteps - 1
+        For x = 0 To nsteps
             If swp(x).G < getminG Then getminG = swp(x).G
         Next
     End Function
@@ -573,28 +573,28 @@ necex:
     Private Function getmaxFB(ByVal swp() As SStruct, ByVal nsteps As Integer) As Single
         Dim x As Integer
         getmaxFB = 0
-        For x = 0 To nsteps - 1
+        For x = 0 To nsteps
             If swp(x).FB > getmaxFB Then getmaxFB = swp(x).FB
         Next
     End Function
     Private Function getminFB(ByVal swp() As SStruct, ByVal nsteps As Integer) As Single
         Dim x As Integer
         getminFB = 1000
-        For x = 0 To nsteps - 1
+        For x = 0 To nsteps
             If swp(x).FB < getminFB Then getminFB = swp(x).FB
         Next
     End Function
     Private Function getmaxZR(ByVal swp() As SStruct, ByVal nsteps As Integer) As Single
         Dim x As Integer
         getmaxZR = 0
-        For x = 0 To nsteps - 1
+        For x = 0 To nsteps
             If swp(x).ZR > getmaxZR Then getmaxZR = swp(x).ZR
         Next
     End Function
     Private Function getminZR(ByVal swp() As SStruct, ByVal nsteps As Integer) As Single
         Dim x As Integer
         getminZR = 1000
-        For x = 0 To nsteps - 1
+        For x = 0 To nsteps
             If swp(x).ZR < getminZR Then getminZR = swp(x).ZR
         Next
     End Function
@@ -602,14 +602,14 @@ necex:
     Private Function getmaxZI(ByVal swp() As SStruct, ByVal nsteps As Integer) As Single
         Dim x As Integer
         getmaxZI = 0
-        For x = 0 To nsteps - 1
+        For x = 0 To nsteps
             If swp(x).ZI > getmaxZI Then getmaxZI = swp(x).ZI
         Next
     End Function
     Private Function getminZI(ByVal swp() As SStruct, ByVal nsteps As Integer) As Single
         Dim x As Integer
         getminZI = 1000
-        For x = 0 To nsteps - 1
+        For x = 0 To nsteps
             If swp(x).ZI < getminZI Then getminZI = swp(x).ZI
         Next
     End Function
@@ -617,14 +617,14 @@ necex:
     Private Function getmaxVS(ByVal swp() As SStruct, ByVal nsteps As Integer) As Single
         Dim x As Integer
         getmaxVS = 0
-        For x = 0 To nsteps - 1
+        For x = 0 To nsteps
             If swp(x).VS > getmaxVS Then getmaxVS = swp(x).VS
         Next
     End Function
     Private Function getminVS(ByVal swp() As SStruct, ByVal nsteps As Integer) As Single
         Dim x As Integer
         getminVS = 1000
-        For x = 0 To nsteps - 1
+        For x = 0 To nsteps
             If swp(x).VS < getminVS Then getminVS = swp(x).VS
         Next
     End Function

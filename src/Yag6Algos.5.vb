@@ -133,7 +133,7 @@ Partial Module Yag6Algos
                     s = s & "      Matching Impedance  " & CStr(.ZREQ) & vbCrLf
 
                 Case "GAMMA"
-                    s = s & "     Gamma Match Parameters   "
+                    s = s & "     Gamma Match Parameters   " & vbCrLf
 
                     s = s & "     Arm Diameter  " & Format(.MDIAM, "0.0###") & "   Spacing  " & Format(.MSPACE, "0.0###") & vbCrLf
                     s = s & "     Arm Length  " & Format(.MLENGTH, "#0.0##") & "   Required Cap (pF) " & Format(.MCAP, "####0.0") & vbCrLf
@@ -146,7 +146,7 @@ Partial Module Yag6Algos
                     s = s & "      Matching Impedance  " & CStr(.ZREQ) & vbCrLf
 
                 Case "GAMMANOC"
-                    s = s & "     Gamma Match Parameters (No C)  "
+                    s = s & "     Gamma Match Parameters (No C)  " & vbCrLf
                     s = s & "     Arm Diameter " & Format(.MDIAM, "0.0###") & "   Spacing   " & Format(.MSPACE, "0.0###") & vbCrLf
                     s = s & "     Arm Length  " & Format(.MLENGTH, "#0.0##") & vbCrLf
                     s = s & "     Matching Impedance  " & CStr(.ZREQ) & vbCrLf
@@ -219,10 +219,11 @@ Partial Module Yag6Algos
             MyArray(CurAElidx).AYagi.Elem(diri).ELength = MyArray(CurAElidx).AYagi.Elem(diri).ELength - step_Renamed
             LoopCount += 1
             ' LoopCount is shared by both loops, so the 200-step limit covers the whole search. On
-            ' reaching it, the starting length is put back.
+            ' reaching it, the starting length is put back and recalculated.
             If LoopCount > 200 Then
                 MsgBox("Maximum iterations exceeded without convergence", MsgBoxStyle.Critical, "YagiCAD")
                 MyArray(CurAElidx).AYagi.Elem(diri).ELength = mintemp
+                nec2bcalc(MyArray(CurAElidx).AYagi)
                 Yagicad6.Cursor = Cursors.Default
                 Exit Sub
             End If
@@ -247,6 +248,7 @@ Partial Module Yag6Algos
             If LoopCount > 200 Then
                 MsgBox("Maximum iterations exceeded without convergence", MsgBoxStyle.Critical, "YagiCAD")
                 MyArray(CurAElidx).AYagi.Elem(diri).ELength = mintemp
+                nec2bcalc(MyArray(CurAElidx).AYagi)
                 Yagicad6.Cursor = Cursors.Default
                 Exit Sub
             End If
@@ -400,10 +402,11 @@ Partial Module Yag6Algos
                     .Elem(ELnum).ELength = .Elem(ELnum).ELength - step_Renamed
                     iterations += 1
                     ' iterations counts steps across both loops. On passing 200, the starting
-                    ' length is restored.
+                    ' length is restored and recalculated.
                     If iterations > 200 Then
                         MsgBox("Maximum iterations exceeded without convergence", MsgBoxStyle.Critical, "YagiCAD")
                         .Elem(ELnum).ELength = mintemp
+                        nec2bcalc(MyArray(CurAElidx).AYagi)
                         Yagicad6.Cursor = Cursors.Default
                         Exit Sub
                     End If
@@ -423,6 +426,7 @@ Partial Module Yag6Algos
                     If iterations > 200 Then
                         MsgBox("Maximum iterations exceeded without convergence", MsgBoxStyle.Critical, "YagiCAD")
                         .Elem(ELnum).ELength = mintemp
+                        nec2bcalc(MyArray(CurAElidx).AYagi)
                         Yagicad6.Cursor = Cursors.Default
                         Exit Sub
                     End If
@@ -473,6 +477,7 @@ Partial Module Yag6Algos
                     If iterations > 200 Then
                         MsgBox("Maximum iterations exceeded without convergence", MsgBoxStyle.Critical, "YagiCAD")
                         .Elem(ELnum).EPosn = mintemp
+                        nec2bcalc(MyArray(CurAElidx).AYagi)
                         Yagicad6.Cursor = Cursors.Default
                         Exit Sub
                     End If
@@ -492,6 +497,7 @@ Partial Module Yag6Algos
                     If iterations > 200 Then
                         MsgBox("Maximum iterations exceeded without convergence", MsgBoxStyle.Critical, "YagiCAD")
                         .Elem(ELnum).EPosn = mintemp
+                        nec2bcalc(MyArray(CurAElidx).AYagi)
                         Yagicad6.Cursor = Cursors.Default
                         Exit Sub
                     End If

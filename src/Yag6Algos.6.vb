@@ -614,7 +614,7 @@ doneot:
         ' Walk the pattern and treat each point where a rise turns into a fall as a lobe peak.
         ' Peaks equal to MaxGain are the main lobe and are skipped. Flat runs leave the direction
         ' unchanged. The first pass compares point 0 with itself and does nothing.
-        For i = 0 To (patin.Range.NSteps - 1)
+        For i = 0 To patin.Range.NSteps
             newvalue = patin.PatterndB(i)
             If newvalue < oldvalue Then
                 If newdir Then
@@ -635,7 +635,7 @@ doneot:
             oldvalue = newvalue
         Next
         ' Every lobe found so far is counted twice, as if the other side of the pattern were a
-        ' mirror image. A lobe still rising at the last examined point, NSteps - 1, is added once
+        ' mirror image. A lobe still rising at the last point, NSteps, is added once
         ' only below.
         patin.NSL = 2 * patin.NSL
         patin.SLR = 2 * patin.SLR
