@@ -620,12 +620,11 @@ Partial Friend Class Yagicad6
         markdirty(False)
         LoadItemsDirect()
         initializeme()
-        ' The command-line argument is taken to be one path wrapped in a single pair of quotes.
-        ' The first and last characters are dropped, so "C:\a.YC6" becomes C:\a.YC6. A path that
-        ' does not exist is ignored.
+        ' The command-line argument is taken to be one path, quoted or not. Surrounding quotes
+        ' are dropped, so "C:\a.YC6" becomes C:\a.YC6. A path that does not exist is ignored.
         vArg = Command()
         If vArg <> "" Then
-            vArg = vArg.Substring(1, Len(vArg) - 2)
+            vArg = vArg.Trim(""""c)
             If File.Exists(vArg) Then
                 MyArray(CurAElidx).AYagi.MYFILENAME = vArg
                 LoadFile(MyArray(CurAElidx).AYagi.MYFILENAME)
@@ -768,7 +767,7 @@ Partial Friend Class Yagicad6
                         toprint = toprint & "      Arm Length  " + Format(int2ext(.MLENGTH), "#0.0##") & "   Required Cap (pF) " + Format(.MCAP, "####0.0") & vbCrLf
                         toprint = toprint & "      Matching Impedance  " & .ZREQ & vbCrLf
                     Case "GAMMA"
-                        toprint = toprint & "     Gamma Match Parameters   "
+                        toprint = toprint & "     Gamma Match Parameters   " + vbCrLf
                         toprint = toprint & "     Arm Diameter  " + Format(int2ext(.MDIAM), "0.0###") & "   Spacing  " + Format(int2ext(.MSPACE), "0.0###") & vbCrLf
                         toprint = toprint & "     Arm Length  " + Format(int2ext(.MLENGTH), "#0.0##") & "   Required Cap (pF) " + Format(.MCAP, "####0.0") & vbCrLf
                         toprint = toprint & "     Matching Impedance  " & .ZREQ & vbCrLf
@@ -778,7 +777,7 @@ Partial Friend Class Yagicad6
                         toprint = toprint & "      Arm Length  " + Format(int2ext(.MLENGTH), "#0.0##") & vbCrLf
                         toprint = toprint & "      Matching Impedance  " & .ZREQ & vbCrLf
                     Case "GAMMANOC"
-                        toprint = toprint & "     Gamma Match Parameters (No C)  "
+                        toprint = toprint & "     Gamma Match Parameters (No C)  " + vbCrLf
                         toprint = toprint & "     Arm Diameter " + Format(int2ext(.MDIAM), "0.0###") & "   Spacing   " + Format(int2ext(.MSPACE), "0.0###") & vbCrLf
                         toprint = toprint & "     Arm Length  " + Format(int2ext(.MLENGTH), "#0.0##") & vbCrLf
                         toprint = toprint & "     Matching Impedance  " & .ZREQ & vbCrLf
@@ -811,6 +810,7 @@ Partial Friend Class Yagicad6
             ' set.
             .DrawString(toprint, fh, Brushes.Black, LeftMargin, fint)
         End With
+        fs.Dispose() : fh.Dispose()
     End Sub
 
     ''' <summary>
