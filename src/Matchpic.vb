@@ -195,6 +195,7 @@ Public Class matchpic
                 g.DrawLine(myPen, actX(X1), actY(Y1), actX(X2), actY(Y2))
         End Select
 
+        myPen.Dispose()
     End Sub
     Private Sub doarrow(ByRef g As Graphics, ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer, ByVal e As Integer)
         'do an arrow between points
@@ -218,6 +219,7 @@ Public Class matchpic
 
 
 
+        myPen.Dispose()
     End Sub
     ''' <summary>
     ''' Draws the shaft from (x1,y1) to (x2,y2) and two barbs at (x2,y2), all in logical units. The
@@ -258,6 +260,7 @@ Public Class matchpic
         g.DrawLine(myPen, actX(x2), actY(y2), actX(CInt(x2 + arrow_x)), actY(CInt(y2 + arrow_y)))
 
 
+        myPen.Dispose()
     End Sub
     ''' <summary>
     ''' Draws part of the circle of radius R around (X1,Y1) in logical units. With unequal x and y
@@ -278,6 +281,7 @@ Public Class matchpic
         ' the upper half.
         g.DrawArc(myPen, x, y, arcwidth, archeight, froma, toa)
 
+        myPen.Dispose()
     End Sub
 
     ''' <summary>
@@ -905,5 +909,6 @@ Public Class matchpic
                     'do nothing yet
             End Select
         End With
+        myPen.Dispose()
     End Sub
 End Class

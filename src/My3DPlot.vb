@@ -275,6 +275,7 @@ Public Class My3DPlot
         Dim marker_pen2 As New Pen(Color.Red, 1)
         Dim Wirepen As New Pen(Color.Brown, 2)
         Dim HiWirepen As New Pen(Color.LimeGreen, 2)
+        Dim label_font As New Font("Arial", 12, FontStyle.Bold)
 
         marker_pen.EndCap = Drawing2D.LineCap.ArrowAnchor
         marker_pen1.EndCap = Drawing2D.LineCap.ArrowAnchor
@@ -290,22 +291,22 @@ Public Class My3DPlot
         y2 = YP(SOA, 0, 0, phi, theta)
 
         g.DrawLine(marker_pen, x1, y1, x2, y2)
-        g.DrawString("O", New Font("Arial", 12, FontStyle.Bold), Brushes.Black, x1, y1)
-        g.DrawString("X", New Font("Arial", 12, FontStyle.Bold), Brushes.Black, x2, y2)
+        g.DrawString("O", label_font, Brushes.Black, x1, y1)
+        g.DrawString("X", label_font, Brushes.Black, x2, y2)
 
         x1 = XP(0, 0, 0, phi, theta)
         y1 = YP(0, 0, 0, phi, theta)
         x2 = XP(0, 0, SOA, phi, theta)
         y2 = YP(0, 0, SOA, phi, theta)
         g.DrawLine(marker_pen2, x1, y1, x2, y2)
-        g.DrawString("Z", New Font("Arial", 12, FontStyle.Bold), Brushes.Black, x2, y2)
+        g.DrawString("Z", label_font, Brushes.Black, x2, y2)
 
         x1 = XP(0, 0, 0, phi, theta)
         y1 = YP(0, 0, 0, phi, theta)
         x2 = XP(0, SOA, 0, phi, theta)
         y2 = YP(0, SOA, 0, phi, theta)
         g.DrawLine(marker_pen1, x1, y1, x2, y2)
-        g.DrawString("Y", New Font("Arial", 12, FontStyle.Bold), Brushes.Black, x2, y2)
+        g.DrawString("Y", label_font, Brushes.Black, x2, y2)
 
         ' Wires are drawn only after setscale; the axes are drawn even with no data.
         If gotdata Then
@@ -341,6 +342,7 @@ Public Class My3DPlot
         marker_pen2.Dispose()
         Wirepen.Dispose()
         HiWirepen.Dispose()
+        label_font.Dispose()
 
     End Sub
 
@@ -505,6 +507,7 @@ Public Class My3DPlot
 
         Dim header_font As New Font("Arial", 12)
         Dim nec_font As New Font("Arial", 10)
+        Dim label_font As New Font("Arial", 12, FontStyle.Bold)
         Dim page_width As Int32
         Dim page_height As Int32
         Dim X_Left As Int32
@@ -569,9 +572,9 @@ Public Class My3DPlot
         Dim CY As Single
 
         ' The printout keeps the on-screen zoom. It places the origin at the same fraction of the
-        ' page as of the canvas, shifted down by the header height.
+        ' printable area as of the canvas, shifted down by the header height.
         SF = (page_height / scalesize) * zoom
-        CX = GCentreX * page_width / Canvas.Width
+        CX = X_Left + GCentreX * page_width / Canvas.Width
         CY = GCentreY * page_height / Canvas.Height + pos
 
         SOA = scalesize / 4
@@ -582,22 +585,22 @@ Public Class My3DPlot
         y2 = YPE(SOA, 0, 0, GPHI, GTHETA, SF, CY)
 
         g.DrawLine(marker_pen, x1, y1, x2, y2)
-        g.DrawString("O", New Font("Arial", 12, FontStyle.Bold), Brushes.Black, x1, y1)
-        g.DrawString("X", New Font("Arial", 12, FontStyle.Bold), Brushes.Black, x2, y2)
+        g.DrawString("O", label_font, Brushes.Black, x1, y1)
+        g.DrawString("X", label_font, Brushes.Black, x2, y2)
 
         x1 = XPE(0, 0, 0, GPHI, GTHETA, SF, CX)
         y1 = YPE(0, 0, 0, GPHI, GTHETA, SF, CY)
         x2 = XPE(0, 0, SOA, GPHI, GTHETA, SF, CX)
         y2 = YPE(0, 0, SOA, GPHI, GTHETA, SF, CY)
         g.DrawLine(marker_pen2, x1, y1, x2, y2)
-        g.DrawString("Z", New Font("Arial", 12, FontStyle.Bold), Brushes.Black, x2, y2)
+        g.DrawString("Z", label_font, Brushes.Black, x2, y2)
 
         x1 = XPE(0, 0, 0, GPHI, GTHETA, SF, CX)
         y1 = YPE(0, 0, 0, GPHI, GTHETA, SF, CY)
         x2 = XPE(0, SOA, 0, GPHI, GTHETA, SF, CX)
         y2 = YPE(0, SOA, 0, GPHI, GTHETA, SF, CY)
         g.DrawLine(marker_pen1, x1, y1, x2, y2)
-        g.DrawString("Y", New Font("Arial", 12, FontStyle.Bold), Brushes.Black, x2, y2)
+        g.DrawString("Y", label_font, Brushes.Black, x2, y2)
 
         If gotdata Then
 
@@ -625,6 +628,8 @@ Public Class My3DPlot
 
         End If
 
+        header_font.Dispose() : nec_font.Dispose() : label_font.Dispose()
+        marker_pen.Dispose() : marker_pen1.Dispose() : marker_pen2.Dispose() : Wirepen.Dispose() : HiWirepen.Dispose()
     End Sub
 
     Private Sub CopyToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles CopyToolStripMenuItem.Click
@@ -635,6 +640,7 @@ Public Class My3DPlot
 
         Dim header_font As New Font("Arial", 12)
         Dim nec_font As New Font("Arial", 10)
+        Dim label_font As New Font("Arial", 12, FontStyle.Bold)
         Dim pos As Integer = 0
         Dim x1 As Single = 0
         Dim y1 As Single = 0
@@ -690,22 +696,22 @@ Public Class My3DPlot
         y2 = YPE(SOA, 0, 0, GPHI, GTHETA, SF, CY)
 
         g.DrawLine(marker_pen, x1, y1, x2, y2)
-        g.DrawString("O", New Font("Arial", 12, FontStyle.Bold), Brushes.Black, x1, y1)
-        g.DrawString("X", New Font("Arial", 12, FontStyle.Bold), Brushes.Black, x2, y2)
+        g.DrawString("O", label_font, Brushes.Black, x1, y1)
+        g.DrawString("X", label_font, Brushes.Black, x2, y2)
 
         x1 = XPE(0, 0, 0, GPHI, GTHETA, SF, CX)
         y1 = YPE(0, 0, 0, GPHI, GTHETA, SF, CY)
         x2 = XPE(0, 0, SOA, GPHI, GTHETA, SF, CX)
         y2 = YPE(0, 0, SOA, GPHI, GTHETA, SF, CY)
         g.DrawLine(marker_pen2, x1, y1, x2, y2)
-        g.DrawString("Z", New Font("Arial", 12, FontStyle.Bold), Brushes.Black, x2, y2)
+        g.DrawString("Z", label_font, Brushes.Black, x2, y2)
 
         x1 = XPE(0, 0, 0, GPHI, GTHETA, SF, CX)
         y1 = YPE(0, 0, 0, GPHI, GTHETA, SF, CY)
         x2 = XPE(0, SOA, 0, GPHI, GTHETA, SF, CX)
         y2 = YPE(0, SOA, 0, GPHI, GTHETA, SF, CY)
         g.DrawLine(marker_pen1, x1, y1, x2, y2)
-        g.DrawString("Y", New Font("Arial", 12, FontStyle.Bold), Brushes.Black, x2, y2)
+        g.DrawString("Y", label_font, Brushes.Black, x2, y2)
 
         If gotdata Then
 
@@ -735,6 +741,8 @@ Public Class My3DPlot
 
         ' True keeps the image on the clipboard after this application exits.
         Clipboard.SetDataObject(b, True)
+        g.Dispose() : header_font.Dispose() : nec_font.Dispose() : label_font.Dispose()
+        marker_pen.Dispose() : marker_pen1.Dispose() : marker_pen2.Dispose() : Wirepen.Dispose() : HiWirepen.Dispose()
     End Sub
 
     Private Sub ToolStripMenuItem1_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripMenuItem1.Click

@@ -196,6 +196,7 @@ Public Class PolarPlot
         TextWidth = g.MeasureString(mylabel, F)
         g.DrawString(mylabel, F, Brushes.Black, CSng(CentreX - TextWidth.Width / 2), myarea.Top + 20) 'place label
 
+        F.Dispose()
     End Sub
 
     Private Sub Mydogrid(ByVal g As Graphics)
@@ -253,6 +254,7 @@ Public Class PolarPlot
 
         Next
 
+        NormalGridPen.Dispose() : TickPen.Dispose()
     End Sub
 
     Private Sub Gain_Paint(ByVal g As Graphics)
@@ -267,9 +269,9 @@ Public Class PolarPlot
 
         R = CSng(myarea.Width / 2)
 
-        ' Labels cover 0 to 40 dB in rdiv steps. They sit on the horizontal radius left of the
-        ' centre, at the matching ring radius.
-        For I = 0 To 40.0F Step rdiv
+        ' Labels cover 0 to SLFloor dB in rdiv steps, like the rings. They sit on the horizontal
+        ' radius left of the centre, at the matching ring radius.
+        For I = 0 To MyOptions.SLFloor Step rdiv
 
             If MyOptions.GraphStyleOpt = 0 Then
                 Y = CSng(((Math.Pow(0.89, I / 2.0F)) * R))
@@ -283,6 +285,7 @@ Public Class PolarPlot
 
         Next
 
+        F.Dispose()
     End Sub
 
     Private Sub Angle_Paint(ByVal g As Graphics)
@@ -305,6 +308,7 @@ Public Class PolarPlot
 
         Next
 
+        F.Dispose()
     End Sub
 
 End Class
@@ -555,6 +559,7 @@ Public Class XYplot
         TextWidth = g.MeasureString(mylabel, F)
         g.DrawString(mylabel, F, Brushes.Black, CSng(myarea.Left + myarea.Width / 2 - TextWidth.Width / 2), myarea.Top + 10) 'place label
 
+        F.Dispose()
     End Sub
 
     Private Sub Mydogrid(ByVal g As Graphics)
@@ -596,6 +601,7 @@ Public Class XYplot
         g.DrawLine(MySolidPen, myarea.Left, myarea.Top, myarea.Width + myarea.Left, myarea.Top)
         g.DrawLine(MySolidPen, myarea.Left, myarea.Top + myarea.Height, myarea.Width + myarea.Left, myarea.Top + myarea.Height)
 
+        MyMajorDotPen.Dispose() : MyMinorDotPen.Dispose() : MySolidPen.Dispose()
     End Sub
 
     Private Sub myhoriz_Paint(ByVal g As Graphics)
@@ -631,6 +637,7 @@ Public Class XYplot
 
         Next
 
+        F.Dispose()
     End Sub
 
     Private Sub myvert_Paint(ByVal g As Graphics)
@@ -652,6 +659,7 @@ Public Class XYplot
 
         Next
 
+        F.Dispose()
     End Sub
 
 End Class

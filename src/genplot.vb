@@ -99,6 +99,7 @@ Public Class genplot
         End Select
 
 
+        myfont.Dispose() : msize.Dispose()
     End Sub
     Private mydata(,) As Single
     Private Sub genplot_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -221,6 +222,7 @@ Public Class genplot
                 i = i + msize2d.Height + 1
         End Select
         'end of print routine
+        myfont.Dispose() : msize.Dispose()
     End Sub
     Private Sub CopyToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyToolStripMenuItem.Click
         'Created a duplicate of plot area in graphics and then Send the selected plot to the clipboard
@@ -284,6 +286,7 @@ Public Class genplot
         End Select
         ' True keeps the picture on the clipboard after the program exits.
         Clipboard.SetDataObject(mybmp, True)
+        gr.Dispose() : myfont.Dispose() : msize.Dispose()
     End Sub
     Private Sub ExportMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportMenuItem.Click
 
