@@ -433,7 +433,7 @@ Module Globals
     ''' <summary>
     ''' Equal to SoL, so the starting wavelength is exactly 1 m.
     ''' </summary>
-    Public CurFreq As Double = 299.7925
+    Public CurFreq As Double = SoL
 
 
     ''' <summary>
@@ -517,8 +517,8 @@ Module Globals
     ''' <summary>
     ''' NecType values whose output layout the parsers test by number.
     ''' </summary>
-    Enum UNITYEHF
-        FractalEyehf = 2
+    Enum NecEngine
+        MiniNEC3 = 2
     End Enum
 
 End Module

@@ -374,7 +374,7 @@ Public Class My3DPlot
     End Function
 
 
-    Private Sub NECViewer_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub My3DPlot_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim A As String = ""
 
         ' This title text is reused as the header on printouts and in the clipboard image.
@@ -494,7 +494,7 @@ Public Class My3DPlot
         End If
     End Sub
 
-    Private Sub NECViewer_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
+    Private Sub My3DPlot_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
         resizeme()
     End Sub
 
@@ -745,7 +745,7 @@ Public Class My3DPlot
         marker_pen.Dispose() : marker_pen1.Dispose() : marker_pen2.Dispose() : Wirepen.Dispose() : HiWirepen.Dispose()
     End Sub
 
-    Private Sub ToolStripMenuItem1_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripMenuItem1.Click
+    Private Sub PrintToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles PrintToolStripMenuItem.Click
 
         ' Any exception from the dialog or from printing is shown in a message box rather than
         ' passed on.

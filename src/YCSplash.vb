@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 Imports System.Diagnostics
 Public NotInheritable Class YCSplash
 
-    Private Sub SplashScreen1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub YCSplash_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Set up the dialog text at runtime according to the application's assembly information.  
 
         'Application title

@@ -50,7 +50,7 @@ Partial Module Yag6Algos
         Try
             ' NecType 2 writes SOURCE DATA, EFFICIENCY and PATTERN DATA sections. Every other type
             ' is parsed from the necx label on.
-            If MyOptions.NecType <> 2 Then GoTo necx
+            If MyOptions.NecType <> NecEngine.MiniNEC3 Then GoTo necx
             'Find Source Impedance if applicable
             Do Until EOF(1)
                 instring = LineInput(1)
@@ -293,7 +293,7 @@ necex:
             For x2 = 0 To mysweep.Range.NSteps
                 With mysweep.SweepData(x2)
                     'Start parsing off file
-                    If MyOptions.NecType <> 2 Then GoTo necx
+                    If MyOptions.NecType <> NecEngine.MiniNEC3 Then GoTo necx
                     'Find Source Impedance if applicable
                     Do Until EOF(1)
                         instring = LineInput(1)

@@ -7,7 +7,7 @@ Partial Module Yag6Algos
         Dim Ptype As String
         Dim Eldrvn As Integer
 
-        Const MAXCOUNT As Integer = 200
+        Const MAXCOUNT As Integer = maxitr
 
         Dim Count As Integer = 0
 
@@ -186,7 +186,7 @@ Partial Module Yag6Algos
         Dim Etype, Stype, Ptype As String
         Dim Eldrvn As Integer
 
-        Const MAXCOUNT As Integer = 200
+        Const MAXCOUNT As Integer = maxitr
 
         Dim Count As Integer = 0
 
@@ -459,7 +459,7 @@ Partial Module Yag6Algos
             ' The output file is read strictly in sequence, one block per frequency. The three
             ' blocks must appear in sweep order to match BaseFreq stepping by frs.SSize.
             For mxcount = 0 To 2
-                If MyOptions.NecType = 2 Then
+                If MyOptions.NecType = NecEngine.MiniNEC3 Then
                     Do While Not EOF(1)
                         Line1 = LineInput(1)
                         If Line1.Contains("*    SOURCE DATA     *") Then

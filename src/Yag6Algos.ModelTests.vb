@@ -30,7 +30,7 @@ Partial Module Yag6Algos
                 nec2bcalc(myyagi)
                 If myoptions.gainopt = 0 Then
                     ' subtract 2.15 for dipole gain
-                    mystruct(myreg).G = myyagi.GAINDB - 2.15F
+                    mystruct(myreg).G = myyagi.GAINDB - dBi2dBd
                 Else
                     mystruct(myreg).G = myyagi.GAINDB
                 End If
@@ -122,7 +122,7 @@ Partial Module Yag6Algos
     End Sub
 	
     Sub AGT(ByRef LL As Boolean)
-        Dim error_Renamed As Integer
+        Dim retcode As Integer
         Dim myline As String
         Dim average_gain As Single
         Dim SelRange As PRange
@@ -141,10 +141,10 @@ Partial Module Yag6Algos
 
         ' runnec returning 1 is reported as a timeout; any other nonzero value is reported by
         ' number.
-        error_Renamed = runnec()
-        If error_Renamed <> 0 Then
-            If error_Renamed = 1 Then MsgBox("Nec Timeout, increase timeout in Options" & Chr(13) & Chr(10) & "or decrease model complexity", MsgBoxStyle.Critical) : Exit Sub
-            MsgBox("Nec 2 Returned Error no. " & Str(error_Renamed))
+        retcode = runnec()
+        If retcode <> 0 Then
+            If retcode = 1 Then MsgBox("Nec Timeout, increase timeout in Options" & vbCrLf & "or decrease model complexity", MsgBoxStyle.Critical) : Exit Sub
+            MsgBox("Nec 2 Returned Error no. " & Str(retcode))
             Exit Sub
         End If
         Dim efails As Integer = 0
@@ -193,7 +193,7 @@ Partial Module Yag6Algos
         Dim xr As Double
         ' xr is the last element's position in wavelengths, since 299.7925/FREQ is the wavelength
         ' in metres. At xr=1 the two branches give 9.475 and 9.2, a 0.275 step.
-        xr = (myarray(CurAElidx).AYagi.Elem(myarray(CurAElidx).AYagi.Noel - 1).EPosn * myarray(CurAElidx).AYagi.FREQ) / 299.7925
+        xr = (myarray(CurAElidx).AYagi.Elem(myarray(CurAElidx).AYagi.Noel - 1).EPosn * myarray(CurAElidx).AYagi.FREQ) / SoL
         If xr < 1 Then
             'if length is less than lamda/2
             dipolegain = 3.4341 * Math.Log(xr) + 9.475
@@ -281,7 +281,7 @@ Partial Module Yag6Algos
         Dim TotalPowerIn, PartalPowerIn, Theta, PhiTerm, ThetaDown As Double
         Dim ThetaUp, Amatint, Dtheta, Phi, TotalAngle As Double
         Dim theta_increment, phi_increment As Double
-        Dim gainInc, avg_gain As Double
+        Dim avg_gain As Double
         Dim Pphi, Ptheta As Integer
         Dim itheta, iphi, i, j As Integer
 		
@@ -327,7 +327,7 @@ Partial Module Yag6Algos
     End Function
 	
     Sub savefftab(ByVal fname As String)
-        Dim error_Renamed As Integer
+        Dim retcode As Integer
         Dim myline As String
         Dim SelRange As PRange
         Dim freqrange As FRange
@@ -340,10 +340,10 @@ Partial Module Yag6Algos
         '********************************************************************************
         myline = ""
         exportnec(IO.Path.Combine(Application.StartupPath, "DIPNECIF.NEC"), myarray(CurAElidx).AYagi, 4, freqrange, SelRange)
-        error_Renamed = runnec()
-        If error_Renamed <> 0 Then
-            If error_Renamed = 1 Then MsgBox("Nec Timeout, increase timeout in Options" & Chr(13) & Chr(10) & "or decrease model complexity", MsgBoxStyle.Critical) : Exit Sub
-            MsgBox("Nec 2 Returned Error no. " & Str(error_Renamed))
+        retcode = runnec()
+        If retcode <> 0 Then
+            If retcode = 1 Then MsgBox("Nec Timeout, increase timeout in Options" & vbCrLf & "or decrease model complexity", MsgBoxStyle.Critical) : Exit Sub
+            MsgBox("Nec 2 Returned Error no. " & Str(retcode))
             Exit Sub
         End If
         Dim efails As Integer = 0
@@ -498,7 +498,7 @@ Partial Module Yag6Algos
         AddVar("YCENT", myarray(CurAElidx).AYagi.RefY)
         AddVar("ZCENT", myarray(CurAElidx).AYagi.RefZ)
         AddVar("DIAM", elemin.EDiam)
-        AddVar("LAMBDA", 299.7925 / myarray(CurAElidx).AYagi.FREQ)
+        AddVar("LAMBDA", SoL / myarray(CurAElidx).AYagi.FREQ)
         AddVar("ECOND", 0)
         AddVar("P1", elemin.P1)
         AddVar("P2", elemin.P2)
@@ -538,7 +538,7 @@ Partial Module Yag6Algos
 		'myenum is the dl6wu spacing multiplicator * 10
 		'ie. 0 = use fixed space, else calc according to the dl6wu curve.
 		Dim mylambda As Single
-		mylambda = 299.7925 / myfreq
+		mylambda = SoL / myfreq
 		Select Case myenum
 			Case 0
 				getDL6WUspace = 0
@@ -561,7 +561,7 @@ Partial Module Yag6Algos
         With myarray(CurAElidx).AYagi
             ' mydipamp is the boom diameter in wavelengths. A 0.02 m boom at 144 MHz gives
             ' 0.00961, so the default is 0.283 and option 1 gives 0.1105.
-            mydipamp = .BOOMDIAM * .FREQ / 299.7925
+            mydipamp = .BOOMDIAM * .FREQ / SoL
 			
             If .BOOMDIAM <> 0 Then
                 Select Case myoptions.boomopt
@@ -601,7 +601,7 @@ Partial Module Yag6Algos
     Function ASegs(ByVal inlen As Double) As Integer
         Dim halfwave As Double
         Dim segcount As Integer
-        halfwave = 299.7925 / (CurFreq * 2)
+        halfwave = SoL / (CurFreq * 2)
         ' Segments scale with length in half-waves times CurSpHW. At 144 MHz (half-wave 1.041 m),
         ' 1.0 m with CurSpHW=11 gives 10.57, which CInt rounds to 11.
         segcount = CInt(inlen / halfwave * CurSpHW)

@@ -55,7 +55,7 @@ Partial Module Yag6Algos
                     AddVar("DIAM", Yagin.Elem(n).EDiam)
                     ' 299.7925 divided by FREQ in MHz gives the wavelength in metres, e.g. 144 MHz
                     ' gives about 2.082 m.
-                    AddVar("LAMBDA", 299.7925 / Yagin.FREQ)
+                    AddVar("LAMBDA", SoL / Yagin.FREQ)
                     AddVar("ECOND", elementcond(Yagin.Elem(n).EMaterial))
                     AddVar("P1", Yagin.Elem(n).P1)
                     AddVar("P2", Yagin.Elem(n).P2)

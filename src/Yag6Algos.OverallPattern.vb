@@ -17,7 +17,7 @@ Partial Module Yag6Algos
                 ' wavelength, so this is Z0 times tan of the stub's electrical length. For
                 ' example, 144 MHz, MLENGTH 0.2 and ZO 300 give tan(0.604), which is 0.69,
                 ' so xc is about 207 ohms.
-                xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
+                xc = yagin.ZO * Tan(2 * Math.PI * (zs / SoL) * yagin.MLENGTH)
                 ' With zs in MHz and MCAP in pF, this is the capacitor reactance 1/(2 pi f
                 ' C). For example, 144 MHz and 20 pF give about 55.3 ohms.
                 bc = 1000000 / (2 * Math.PI * zs * yagin.MCAP)
@@ -28,7 +28,7 @@ Partial Module Yag6Algos
                 zyj -= bc * 2
 
             Case "FOLDED"
-                xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
+                xc = yagin.ZO * Tan(2 * Math.PI * (zs / SoL) * yagin.MLENGTH)
                 bc = 1000000 / (2 * Math.PI * zs * yagin.MCAP)
                 'series tl and capacitor
 
@@ -40,7 +40,7 @@ Partial Module Yag6Algos
                 zyj *= 2.0F
 
             Case "GAMMA"
-                xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
+                xc = yagin.ZO * Tan(2 * Math.PI * (zs / SoL) * yagin.MLENGTH)
                 bc = 1000000 / (2 * Math.PI * zs * yagin.MCAP)
                 'series tl and capacitor
 
@@ -49,21 +49,21 @@ Partial Module Yag6Algos
                 zyj -= bc 'adjust for capacitor in series with this
 
             Case "TEENOC"
-                xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
+                xc = yagin.ZO * Tan(2 * Math.PI * (zs / SoL) * yagin.MLENGTH)
                 'series tl
 
                 zyr = RealZp(0, 2 * xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
                 zyj = ImZp(0, 2 * xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
 
             Case "GAMMANOC"
-                xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
+                xc = yagin.ZO * Tan(2 * Math.PI * (zs / SoL) * yagin.MLENGTH)
                 'series tl
 
                 zyr = RealZp(0, xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
                 zyj = ImZp(0, xc, yagin.AP12 * znecr, yagin.AP12 * znecj)
 
             Case "OMEGA"
-                xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
+                xc = yagin.ZO * Tan(2 * Math.PI * (zs / SoL) * yagin.MLENGTH)
                 bc = 1000000 / (2 * Math.PI * zs * yagin.MCAP)
                 Dim bc1 As Single = 1000000 / (2 * Math.PI * zs * yagin.MCAP2)
                 'series tl and capacitors
@@ -94,7 +94,7 @@ Partial Module Yag6Algos
 
             Case "HAIRPIN"
                 'load with L
-                xc = yagin.ZO * Tan(2 * Math.PI * (zs / 299.7925) * yagin.MLENGTH)
+                xc = yagin.ZO * Tan(2 * Math.PI * (zs / SoL) * yagin.MLENGTH)
                 zyr = ((xc * znecr * (znecj + xc)) - (znecr * xc * znecj)) / (znecr * znecr + (znecj + xc) * (znecj + xc))
                 zyj = ((znecr * znecr * xc) + (xc * znecj * (znecj + xc))) / (znecr * znecr + (znecj + xc) * (znecj + xc))
 
@@ -113,25 +113,25 @@ Partial Module Yag6Algos
 
         Dim NECPR As PRange
         Dim retcode As Integer
-        Dim theForm2 As FreqFromTo
+        Dim swpngsetup As FreqFromTo
         Dim success As Boolean
         Dim znecr As Single, znecj As Single
 
         Dim zyr As Single, zyj As Single
         Dim zs As Single
         Dim oneline As String
-        Dim babble() As String
+        Dim tstrings() As String
         Dim ResLine As Boolean
         Dim refcoh As Single
 
 
-        theForm2 = New FreqFromTo
-        theForm2.Fin = yagin.FREQ
+        swpngsetup = New FreqFromTo
+        swpngsetup.Fin = yagin.FREQ
         ' On cancel the sweep range is left unchanged and False is returned.
-        If theForm2.ShowDialog <> DialogResult.OK Then getnec2overall = False : Exit Function
+        If swpngsetup.ShowDialog <> DialogResult.OK Then getnec2overall = False : Exit Function
         With mysweep.Range
-            .FTO = theForm2.FTo
-            .FFROM = theForm2.FFrom
+            .FTO = swpngsetup.FTo
+            .FFROM = swpngsetup.FFrom
             ' The loop below runs from 0 to NSteps, so both ends are included. For example, 140 to
             ' 150 MHz with 10 steps gives 1 MHz steps and 11 points.
             .SSize = (.FTO - .FFROM) / .NSteps
@@ -179,7 +179,7 @@ Partial Module Yag6Algos
                 ' Every search below scans forward only. Each frequency's blocks must therefore
                 ' appear in file order, and the next step resumes where this one stopped.
                 With mysweep.SweepData(i)
-                    If MyOptions.NecType = UNITYEHF.FractalEyehf Then
+                    If MyOptions.NecType = NecEngine.MiniNEC3 Then
 
                         Do While Not EOF(1)
                             oneline = LineInput(1)
@@ -194,13 +194,13 @@ Partial Module Yag6Algos
                             oneline = LineInput(1)
                             oneline = LineInput(1)
                             oneline = LineInput(1)
-                            babble = parsestring(oneline)
-                            'babble(2) is like (12.22+j33.5)
-                            'babble(2) is like j(34.5)
-                            'babble(2) is like (12.22-j33.5)
-                            'babble(4) is like (-12.22)
-                            .ZR = D2C(babble(2).Substring(1))
-                            .ZI = D2C(babble(4))
+                            tstrings = parsestring(oneline)
+                            'tstrings(2) is like (12.22+j33.5)
+                            'tstrings(2) is like j(34.5)
+                            'tstrings(2) is like (12.22-j33.5)
+                            'tstrings(4) is like (-12.22)
+                            .ZR = D2C(tstrings(2).Substring(1))
+                            .ZI = D2C(tstrings(4))
                         End If
 
                         ResLine = False
@@ -215,8 +215,8 @@ Partial Module Yag6Algos
                         Loop
 
                         If ResLine Then
-                            babble = parsestring(oneline)
-                            .EF = D2C(babble(2)).Replace("%", "")
+                            tstrings = parsestring(oneline)
+                            .EF = D2C(tstrings(2)).Replace("%", "")
                         End If
 
                         'goto reads of the type of calculation in Nec2 output
@@ -237,11 +237,11 @@ Partial Module Yag6Algos
                             oneline = LineInput(1)
                             oneline = LineInput(1)
                             oneline = LineInput(1)
-                            babble = parsestring(oneline)
-                            .G = D2C(babble(4))
+                            tstrings = parsestring(oneline)
+                            .G = D2C(tstrings(4))
                             oneline = LineInput(1)
-                            babble = parsestring(oneline)
-                            .FB = D2C(babble(4))
+                            tstrings = parsestring(oneline)
+                            .FB = D2C(tstrings(4))
                             ' FB is the first pattern row minus the second, so those two rows must
                             ' be the forward and rear directions. For example, 12.1 and -8.4 give
                             ' 20.5 dB.
@@ -270,15 +270,15 @@ Partial Module Yag6Algos
 
                             oneline = LineInput(1) ' read dummy data line
 
-                            babble = parsestring(oneline)
+                            tstrings = parsestring(oneline)
 
                             ' NecType 4 output has one extra column before the impedance.
                             If MyOptions.NecType = 4 Then
-                                .ZR = D2C(babble(7))
-                                .ZI = D2C(babble(8))
+                                .ZR = D2C(tstrings(7))
+                                .ZI = D2C(tstrings(8))
                             Else
-                                .ZR = D2C(babble(6))
-                                .ZI = D2C(babble(7))
+                                .ZR = D2C(tstrings(6))
+                                .ZI = D2C(tstrings(7))
                             End If
 
 
@@ -304,8 +304,8 @@ Partial Module Yag6Algos
                             ' A trimmed line shorter than three characters throws here, which ends
                             ' the whole sweep through the Catch below.
                             If oneline.Trim.Substring(0, 3) = "NET" Then oneline = LineInput(1)
-                            babble = parsestring(oneline)
-                            .EF = D2C(babble(2))
+                            tstrings = parsestring(oneline)
+                            .EF = D2C(tstrings(2))
                         End If
 
                         ResLine = False
@@ -323,11 +323,11 @@ Partial Module Yag6Algos
                             oneline = LineInput(1)
                             oneline = LineInput(1)
                             oneline = LineInput(1)
-                            babble = parsestring(oneline)
-                            .G = D2C(babble(4))
+                            tstrings = parsestring(oneline)
+                            .G = D2C(tstrings(4))
                             oneline = LineInput(1)
-                            babble = parsestring(oneline)
-                            .FB = D2C(babble(4))
+                            tstrings = parsestring(oneline)
+                            .FB = D2C(tstrings(4))
                             .FB = .G - .FB
                         End If
 
@@ -337,7 +337,7 @@ Partial Module Yag6Algos
 
                 ' When gainopt is 0, gain is shifted from dBi to dBd by the dipole's 2.15 dB. This
                 ' matches the axis label chosen in overalldisplay.
-                If MyOptions.gainopt = 0 Then mysweep.SweepData(i).G -= 2.15F
+                If MyOptions.gainopt = 0 Then mysweep.SweepData(i).G -= dBi2dBd
 
                 znecr = mysweep.SweepData(i).ZR
                 znecj = mysweep.SweepData(i).ZI
@@ -459,7 +459,7 @@ Partial Module Yag6Algos
         Dim success As Boolean
 
         Dim oneline As String
-        Dim babble() As String
+        Dim tstrings() As String
         Dim found As Boolean
         ' The NSteps + 1 points span 0 to 180 degrees. For example, 36 steps give 5 degrees per
         ' point.
@@ -530,9 +530,9 @@ Partial Module Yag6Algos
                 oneline = LineInput(1)
                 For i = 0 To patn.E.Range.NSteps
                     oneline = LineInput(1) 'E Plane is horizontal XY plane angle axis increasing anticlockwise in all versions
-                    babble = parsestring(oneline)
+                    tstrings = parsestring(oneline)
 
-                    patn.E.PatterndB(i) = D2C(babble(4))
+                    patn.E.PatterndB(i) = D2C(tstrings(4))
                     'find the strongest pattern point
                     If patn.E.PatterndB(i) > patn.E.MaxGain Then
                         patn.E.MaxGain = patn.E.PatterndB(i)
@@ -561,9 +561,9 @@ Partial Module Yag6Algos
                 oneline = LineInput(1)
                 For i = 0 To patn.H.Range.NSteps
                     oneline = LineInput(1)
-                    babble = parsestring(oneline)
+                    tstrings = parsestring(oneline)
 
-                    patn.H.PatterndB(i) = D2C(babble(4))
+                    patn.H.PatterndB(i) = D2C(tstrings(4))
 
                 Next
 

@@ -190,7 +190,7 @@ Partial Module Yag6Algos
     Public Sub RESONATE(ByRef resval As Single)
         'DOES SINGLE RESONATE USING BISECTOR LOOP
         Dim diri As Integer
-        Dim step_Renamed, midsolstart, midsolend, DELFORCE As Single
+        Dim stepsize, midsolstart, midsolend, DELFORCE As Single
         ' This doesnt know about Parasitic elements - ONLY CHANGES DRIVEN
         Dim LoopCount As Integer
         Dim mintemp, diritemp As Single
@@ -201,8 +201,8 @@ Partial Module Yag6Algos
         diri = finddrv(MyArray(CurAElidx).AYagi) ' RESONATE ONLY LENGTH OF FIRST DRIVEN ELEMENT
         ' Step is a thousandth of a wavelength with FREQ in MHz: 144 gives 0.2997925/144, about
         ' 0.00208. Above about 300 MHz the 0.001 floor takes over.
-        step_Renamed = 0.2997925 / MyArray(CurAElidx).AYagi.FREQ
-        If step_Renamed < 0.001 Then step_Renamed = 0.001
+        stepsize = 0.2997925 / MyArray(CurAElidx).AYagi.FREQ
+        If stepsize < 0.001 Then stepsize = 0.001
         midsolend = -1
         midsolstart = -1
 
@@ -216,11 +216,11 @@ Partial Module Yag6Algos
         ' Walks the length down while the score does not fall, and diritemp keeps the best length
         ' so far. A tie counts as progress, so a flat response keeps walking until the step limit.
         Do While midsolstart = -1
-            MyArray(CurAElidx).AYagi.Elem(diri).ELength = MyArray(CurAElidx).AYagi.Elem(diri).ELength - step_Renamed
+            MyArray(CurAElidx).AYagi.Elem(diri).ELength = MyArray(CurAElidx).AYagi.Elem(diri).ELength - stepsize
             LoopCount += 1
             ' LoopCount is shared by both loops, so the 200-step limit covers the whole search. On
             ' reaching it, the starting length is put back and recalculated.
-            If LoopCount > 200 Then
+            If LoopCount > maxitr Then
                 MsgBox("Maximum iterations exceeded without convergence", MsgBoxStyle.Critical, "YagiCAD")
                 MyArray(CurAElidx).AYagi.Elem(diri).ELength = mintemp
                 nec2bcalc(MyArray(CurAElidx).AYagi)
@@ -243,9 +243,9 @@ Partial Module Yag6Algos
         ' midsolstart, so on exit midsolstart, DELFORCE and midsolend are three samples one step
         ' apart around diritemp.
         Do While midsolend = -1
-            MyArray(CurAElidx).AYagi.Elem(diri).ELength = diritemp + step_Renamed
+            MyArray(CurAElidx).AYagi.Elem(diri).ELength = diritemp + stepsize
             LoopCount += 1
-            If LoopCount > 200 Then
+            If LoopCount > maxitr Then
                 MsgBox("Maximum iterations exceeded without convergence", MsgBoxStyle.Critical, "YagiCAD")
                 MyArray(CurAElidx).AYagi.Elem(diri).ELength = mintemp
                 nec2bcalc(MyArray(CurAElidx).AYagi)
@@ -264,7 +264,7 @@ Partial Module Yag6Algos
 
         Loop
         ' min = M + D(S - E)/(2*S - 4*DELF + 2*E)
-        MyArray(CurAElidx).AYagi.Elem(diri).ELength = diritemp + step_Renamed * (midsolstart - midsolend) / (2 * midsolstart - 4 * DELFORCE + 2 * midsolend)
+        MyArray(CurAElidx).AYagi.Elem(diri).ELength = diritemp + stepsize * (midsolstart - midsolend) / (2 * midsolstart - 4 * DELFORCE + 2 * midsolend)
 
         ' Recalculates so IMAGZ and the other results match the fitted length.
         nec2bcalc(MyArray(CurAElidx).AYagi)
@@ -318,7 +318,7 @@ Partial Module Yag6Algos
             End If
             ' Diameter over the wavelength 299.7925/FREQ. For example, 0.02 at 144 MHz gives about
             ' 0.0096.
-            boomwl = CSng(.BOOMDIAM * .FREQ / 299.7925)
+            boomwl = CSng(.BOOMDIAM * .FREQ / SoL)
 
 
             If .BOOMDIAM <> 0 Then
@@ -358,7 +358,7 @@ Partial Module Yag6Algos
         ' original value if the gain got worse.
         Dim iterations As Integer  ' run limiter 
         Dim dIni, dFin As Single
-        Dim mintemp, step_Renamed, midsolstart, midsolend, DELFORCE As Single
+        Dim mintemp, stepsize, midsolstart, midsolend, DELFORCE As Single
         Dim dlgResult As System.Windows.Forms.DialogResult
         Dim ELnum As Integer    ' element no. to be optimised 
         Dim Etype As String    ' element type = length or spacing 
@@ -384,8 +384,8 @@ Partial Module Yag6Algos
                 ' BISECTION LENGTH
 
 
-                step_Renamed = 0.2997925 / MyArray(CurAElidx).AYagi.FREQ
-                If step_Renamed < 0.001 Then step_Renamed = 0.001
+                stepsize = 0.2997925 / MyArray(CurAElidx).AYagi.FREQ
+                If stepsize < 0.001 Then stepsize = 0.001
                 midsolend = -1
                 midsolstart = -1
 
@@ -399,11 +399,11 @@ Partial Module Yag6Algos
                 ' Same two-sided step search and parabola fit as RESONATE, scored on GAINDB
                 ' directly. The step is a thousandth of a wavelength, with a floor of 0.001.
                 Do While midsolstart = -1
-                    .Elem(ELnum).ELength = .Elem(ELnum).ELength - step_Renamed
+                    .Elem(ELnum).ELength = .Elem(ELnum).ELength - stepsize
                     iterations += 1
                     ' iterations counts steps across both loops. On passing 200, the starting
                     ' length is restored and recalculated.
-                    If iterations > 200 Then
+                    If iterations > maxitr Then
                         MsgBox("Maximum iterations exceeded without convergence", MsgBoxStyle.Critical, "YagiCAD")
                         .Elem(ELnum).ELength = mintemp
                         nec2bcalc(MyArray(CurAElidx).AYagi)
@@ -421,9 +421,9 @@ Partial Module Yag6Algos
                 Loop
 
                 Do While midsolend = -1
-                    .Elem(ELnum).ELength = dFin + step_Renamed
+                    .Elem(ELnum).ELength = dFin + stepsize
                     iterations += 1
-                    If iterations > 200 Then
+                    If iterations > maxitr Then
                         MsgBox("Maximum iterations exceeded without convergence", MsgBoxStyle.Critical, "YagiCAD")
                         .Elem(ELnum).ELength = mintemp
                         nec2bcalc(MyArray(CurAElidx).AYagi)
@@ -442,7 +442,7 @@ Partial Module Yag6Algos
                 Loop
 
                 ' min = M + D(S - E)/(2*S - 4*DELF + 2*E)
-                .Elem(ELnum).ELength = dFin + step_Renamed * (midsolstart - midsolend) / (2 * midsolstart - 4 * DELFORCE + 2 * midsolend)
+                .Elem(ELnum).ELength = dFin + stepsize * (midsolstart - midsolend) / (2 * midsolstart - 4 * DELFORCE + 2 * midsolend)
 
 
                 nec2bcalc(MyArray(CurAElidx).AYagi)
@@ -459,8 +459,8 @@ Partial Module Yag6Algos
                 '*****************************************************************
             ElseIf Etype = "S" Then
                 'BISECTION SPACING
-                step_Renamed = 0.2997925 / MyArray(CurAElidx).AYagi.FREQ
-                If step_Renamed < 0.001 Then step_Renamed = 0.001
+                stepsize = 0.2997925 / MyArray(CurAElidx).AYagi.FREQ
+                If stepsize < 0.001 Then stepsize = 0.001
                 midsolend = -1
                 midsolstart = -1
 
@@ -472,9 +472,9 @@ Partial Module Yag6Algos
                 DELFORCE = .GAINDB
 
                 Do While midsolstart = -1
-                    .Elem(ELnum).EPosn = .Elem(ELnum).EPosn - step_Renamed
+                    .Elem(ELnum).EPosn = .Elem(ELnum).EPosn - stepsize
                     iterations += 1
-                    If iterations > 200 Then
+                    If iterations > maxitr Then
                         MsgBox("Maximum iterations exceeded without convergence", MsgBoxStyle.Critical, "YagiCAD")
                         .Elem(ELnum).EPosn = mintemp
                         nec2bcalc(MyArray(CurAElidx).AYagi)
@@ -492,9 +492,9 @@ Partial Module Yag6Algos
                 Loop
 
                 Do While midsolend = -1
-                    .Elem(ELnum).EPosn = dFin + step_Renamed
+                    .Elem(ELnum).EPosn = dFin + stepsize
                     iterations += 1
-                    If iterations > 200 Then
+                    If iterations > maxitr Then
                         MsgBox("Maximum iterations exceeded without convergence", MsgBoxStyle.Critical, "YagiCAD")
                         .Elem(ELnum).EPosn = mintemp
                         nec2bcalc(MyArray(CurAElidx).AYagi)
@@ -513,7 +513,7 @@ Partial Module Yag6Algos
                 Loop
 
                 ' min = M + D(S - E)/(2*S - 4*DELF + 2*E)
-                .Elem(ELnum).EPosn = dFin + step_Renamed * (midsolstart - midsolend) / (2 * midsolstart - 4 * DELFORCE + 2 * midsolend)
+                .Elem(ELnum).EPosn = dFin + stepsize * (midsolstart - midsolend) / (2 * midsolstart - 4 * DELFORCE + 2 * midsolend)
 
 
                 nec2bcalc(MyArray(CurAElidx).AYagi)

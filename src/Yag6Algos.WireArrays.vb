@@ -30,7 +30,7 @@ Partial Module Yag6Algos
                         AddVar("DIAM", MyArray(CurAElidx).AYagi.Elem(elementidx).EDiam)
                         ' Wavelength from frequency, e.g. 299.7925 / 14.2 gives about 21.11 for
                         ' LAMBDA.
-                        AddVar("LAMBDA", 299.7925 / MyArray(CurAElidx).AYagi.FREQ)
+                        AddVar("LAMBDA", SoL / MyArray(CurAElidx).AYagi.FREQ)
                         AddVar("ECOND", elementcond(MyArray(CurAElidx).AYagi.Elem(elementidx).EMaterial))
                         AddVar("P1", MyArray(CurAElidx).AYagi.Elem(elementidx).P1)
                         AddVar("P2", MyArray(CurAElidx).AYagi.Elem(elementidx).P2)
@@ -121,7 +121,7 @@ Partial Module Yag6Algos
                     AddVar("YCENT", Yagin.RefY)
                     AddVar("ZCENT", Yagin.RefZ)
                     AddVar("DIAM", Yagin.Elem(elementidx).EDiam)
-                    AddVar("LAMBDA", 299.7925 / Yagin.FREQ)
+                    AddVar("LAMBDA", SoL / Yagin.FREQ)
                     AddVar("ECOND", elementcond(Yagin.Elem(elementidx).EMaterial))
                     AddVar("P1", Yagin.Elem(elementidx).P1)
                     AddVar("P2", Yagin.Elem(elementidx).P2)

@@ -1,6 +1,4 @@
 Imports YagiCAD.Yag6Algos
-Imports YagiCAD.Form1
-Imports YagiCAD.GlobalArrays
 Imports YagiCAD.Globals
 
 Partial Module Yag6Algos
@@ -345,7 +343,7 @@ Partial Module Yag6Algos
     End Function
 
     Sub initializeme()
-        MyArray(CurAElidx).AYagi.Elem = New AElement(50) {}
+        MyArray(CurAElidx).AYagi.Elem = New AElement(Maxels) {}
 
         ' inityagi writes Elem(0), so the array must be allocated first.
         inityagi(MyArray(CurAElidx).AYagi)
@@ -531,7 +529,7 @@ Partial Module Yag6Algos
         With MyArray(CurAElidx).AYagi
             Dim b As Integer
             ' Elem has 51 slots, and this check caps a design at 49 elements after the add.
-            If (.Noel + 2) > 50 Then
+            If (.Noel + 2) > Maxels Then
                 MsgBox("Add failed too many elements", 0 + 48)
                 Exit Sub
             End If
@@ -612,7 +610,7 @@ Partial Module Yag6Algos
     End Sub
     Sub Printcr(ByVal fn As Integer, ByVal strin As String)
         ' Print adds no line end, so CRLF is appended here.
-        Dim OutStr As String = strin & Chr(13) & Chr(10)
+        Dim OutStr As String = strin & vbCrLf
         Print(fn, OutStr)
     End Sub
 
@@ -713,7 +711,7 @@ Partial Module Yag6Algos
             .AP12 = YagiFrom.AP12
             .XIN = YagiFrom.XIN
             ' Elem is rebuilt at 51 slots and only the first Noel elements are copied.
-            .Elem = New AElement(50) {}
+            .Elem = New AElement(Maxels) {}
             For i = 0 To YagiFrom.Noel - 1
                 .Elem(i).ELength = YagiFrom.Elem(i).ELength
                 .Elem(i).EDiam = YagiFrom.Elem(i).EDiam

@@ -40,10 +40,10 @@
     Public WithEvents gainmenu As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents fbmenu As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents slmenu As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents Owait As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents owamenu As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents resmenu As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents automenu As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents Calclulatemenu As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents Calculatemenu As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents matchmenu As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents scalemenu As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents rectangularmenu As System.Windows.Forms.ToolStripMenuItem
@@ -105,11 +105,11 @@
         Me.Exitmenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.Editmenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.addelem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.addelemafter = New System.Windows.Forms.ToolStripMenuItem()
         Me.delelem = New System.Windows.Forms.ToolStripMenuItem()
         Me.dumo = New System.Windows.Forms.ToolStripSeparator()
         Me.copytextmenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.Calclulatemenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Calculatemenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.basicmenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.patternmenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.Sweepmenu = New System.Windows.Forms.ToolStripMenuItem()
@@ -118,7 +118,7 @@
         Me.gainmenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.fbmenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.slmenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.Owait = New System.Windows.Forms.ToolStripMenuItem()
+        Me.owamenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.resmenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.Toolboxmenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.matchmenu = New System.Windows.Forms.ToolStripMenuItem()
@@ -134,9 +134,9 @@
         Me.AutoGainTestToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.AverageGainLosslessToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.AntTemp = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem2 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.detailmenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
-        Me.ToolStripMenuItem3 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.nectiemenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.dum4 = New System.Windows.Forms.ToolStripSeparator()
         Me.optionmenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.helpmenu = New System.Windows.Forms.ToolStripMenuItem()
@@ -170,7 +170,7 @@
         Me.ElementsView = New System.Windows.Forms.DataGridView()
         Me.PrintDialog1 = New System.Windows.Forms.PrintDialog()
         Me.PrintDocument1 = New System.Drawing.Printing.PrintDocument()
-        Me.ToolStripMenuItem4 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.elibmenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.MainMenu1.SuspendLayout()
         Me.Frame3.SuspendLayout()
         Me.Frame1.SuspendLayout()
@@ -179,7 +179,7 @@
         '
         'MainMenu1
         '
-        Me.MainMenu1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Filemenu, Me.Editmenu, Me.Calclulatemenu, Me.Toolboxmenu, Me.helpmenu})
+        Me.MainMenu1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Filemenu, Me.Editmenu, Me.Calculatemenu, Me.Toolboxmenu, Me.helpmenu})
         Me.MainMenu1.Location = New System.Drawing.Point(0, 0)
         Me.MainMenu1.Name = "MainMenu1"
         Me.MainMenu1.Size = New System.Drawing.Size(634, 24)
@@ -272,7 +272,7 @@
         '
         'Editmenu
         '
-        Me.Editmenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.addelem, Me.ToolStripMenuItem1, Me.delelem, Me.dumo, Me.copytextmenu})
+        Me.Editmenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.addelem, Me.addelemafter, Me.delelem, Me.dumo, Me.copytextmenu})
         Me.Editmenu.Name = "Editmenu"
         Me.Editmenu.Size = New System.Drawing.Size(39, 20)
         Me.Editmenu.Text = "&Edit"
@@ -283,11 +283,11 @@
         Me.addelem.Size = New System.Drawing.Size(179, 22)
         Me.addelem.Text = "Add Element &Before"
         '
-        'ToolStripMenuItem1
+        'addelemafter
         '
-        Me.ToolStripMenuItem1.Name = "ToolStripMenuItem1"
-        Me.ToolStripMenuItem1.Size = New System.Drawing.Size(179, 22)
-        Me.ToolStripMenuItem1.Text = "Add Element &After"
+        Me.addelemafter.Name = "addelemafter"
+        Me.addelemafter.Size = New System.Drawing.Size(179, 22)
+        Me.addelemafter.Text = "Add Element &After"
         '
         'delelem
         '
@@ -306,12 +306,12 @@
         Me.copytextmenu.Size = New System.Drawing.Size(179, 22)
         Me.copytextmenu.Text = "&CopyText"
         '
-        'Calclulatemenu
+        'Calculatemenu
         '
-        Me.Calclulatemenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.basicmenu, Me.patternmenu, Me.Sweepmenu, Me.overallmenu, Me.automenu})
-        Me.Calclulatemenu.Name = "Calclulatemenu"
-        Me.Calclulatemenu.Size = New System.Drawing.Size(68, 20)
-        Me.Calclulatemenu.Text = "&Calculate"
+        Me.Calculatemenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.basicmenu, Me.patternmenu, Me.Sweepmenu, Me.overallmenu, Me.automenu})
+        Me.Calculatemenu.Name = "Calculatemenu"
+        Me.Calculatemenu.Size = New System.Drawing.Size(68, 20)
+        Me.Calculatemenu.Text = "&Calculate"
         '
         'basicmenu
         '
@@ -339,7 +339,7 @@
         '
         'automenu
         '
-        Me.automenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.gainmenu, Me.fbmenu, Me.slmenu, Me.Owait, Me.resmenu})
+        Me.automenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.gainmenu, Me.fbmenu, Me.slmenu, Me.owamenu, Me.resmenu})
         Me.automenu.Name = "automenu"
         Me.automenu.Size = New System.Drawing.Size(151, 22)
         Me.automenu.Text = "&Auto Optimise"
@@ -362,11 +362,11 @@
         Me.slmenu.Size = New System.Drawing.Size(144, 22)
         Me.slmenu.Text = "&Pattern"
         '
-        'Owait
+        'owamenu
         '
-        Me.Owait.Name = "Owait"
-        Me.Owait.Size = New System.Drawing.Size(144, 22)
-        Me.Owait.Text = "&OWA Overall"
+        Me.owamenu.Name = "owamenu"
+        Me.owamenu.Size = New System.Drawing.Size(144, 22)
+        Me.owamenu.Text = "&OWA Overall"
         '
         'resmenu
         '
@@ -376,7 +376,7 @@
         '
         'Toolboxmenu
         '
-        Me.Toolboxmenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.matchmenu, Me.scalemenu, Me.effectivemenu, Me.boommenu, Me.ViewMenu, Me.convmenu, Me.AntTemp, Me.ToolStripMenuItem2, Me.ToolStripSeparator1, Me.ToolStripMenuItem3, Me.dum4, Me.optionmenu})
+        Me.Toolboxmenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.matchmenu, Me.scalemenu, Me.effectivemenu, Me.boommenu, Me.ViewMenu, Me.convmenu, Me.AntTemp, Me.detailmenu, Me.ToolStripSeparator1, Me.nectiemenu, Me.dum4, Me.optionmenu})
         Me.Toolboxmenu.Name = "Toolboxmenu"
         Me.Toolboxmenu.Size = New System.Drawing.Size(61, 20)
         Me.Toolboxmenu.Text = "&Toolbox"
@@ -461,22 +461,22 @@
         Me.AntTemp.Size = New System.Drawing.Size(188, 22)
         Me.AntTemp.Text = "&Antenna Temperature"
         '
-        'ToolStripMenuItem2
+        'detailmenu
         '
-        Me.ToolStripMenuItem2.Name = "ToolStripMenuItem2"
-        Me.ToolStripMenuItem2.Size = New System.Drawing.Size(188, 22)
-        Me.ToolStripMenuItem2.Text = "&Detail Notes"
+        Me.detailmenu.Name = "detailmenu"
+        Me.detailmenu.Size = New System.Drawing.Size(188, 22)
+        Me.detailmenu.Text = "&Detail Notes"
         '
         'ToolStripSeparator1
         '
         Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
         Me.ToolStripSeparator1.Size = New System.Drawing.Size(185, 6)
         '
-        'ToolStripMenuItem3
+        'nectiemenu
         '
-        Me.ToolStripMenuItem3.Name = "ToolStripMenuItem3"
-        Me.ToolStripMenuItem3.Size = New System.Drawing.Size(188, 22)
-        Me.ToolStripMenuItem3.Text = "&NEC-TIE"
+        Me.nectiemenu.Name = "nectiemenu"
+        Me.nectiemenu.Size = New System.Drawing.Size(188, 22)
+        Me.nectiemenu.Text = "&NEC-TIE"
         '
         'dum4
         '
@@ -491,7 +491,7 @@
         '
         'helpmenu
         '
-        Me.helpmenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.helpdmenu, Me.ToolStripMenuItem4, Me.dum3, Me.aboutmenu})
+        Me.helpmenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.helpdmenu, Me.elibmenu, Me.dum3, Me.aboutmenu})
         Me.helpmenu.Name = "helpmenu"
         Me.helpmenu.Size = New System.Drawing.Size(44, 20)
         Me.helpmenu.Text = "&Help"
@@ -840,11 +840,11 @@
         '
         Me.PrintDialog1.UseEXDialog = True
         '
-        'ToolStripMenuItem4
+        'elibmenu
         '
-        Me.ToolStripMenuItem4.Name = "ToolStripMenuItem4"
-        Me.ToolStripMenuItem4.Size = New System.Drawing.Size(180, 22)
-        Me.ToolStripMenuItem4.Text = "&Element Library"
+        Me.elibmenu.Name = "elibmenu"
+        Me.elibmenu.Size = New System.Drawing.Size(180, 22)
+        Me.elibmenu.Text = "&Element Library"
         '
         'Yagicad6
         '
@@ -880,7 +880,7 @@
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
     Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
     Friend WithEvents ElementsView As System.Windows.Forms.DataGridView
-    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents addelemafter As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DimsLab As System.Windows.Forms.Label
     Public WithEvents NumWLbl As System.Windows.Forms.Label
     Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
@@ -893,11 +893,11 @@
     Friend WithEvents ASCIIToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents AntTemp As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FFTablesave As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents detailmenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents nectiemenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents AverageGainLosslessToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents EzNECToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents elibmenu As System.Windows.Forms.ToolStripMenuItem
 #End Region
 End Class

@@ -35,7 +35,7 @@ Partial Friend Class Yagicad6
     ''' </summary>
     Private Sub addelem_Click(sender As Object, e As EventArgs) Handles addelem.Click
         Dim curloc As Int32
-        Dim Eztemp As Globals.AElement
+        Dim newelem As Globals.AElement
 
         Loading = True
         Try
@@ -44,11 +44,10 @@ Partial Friend Class Yagicad6
             curloc = 0
         End Try
         ' Edrv is cleared on the template so the inserted element is not marked driven.
-        Eztemp = New Globals.AElement
-        Eztemp = MyArray(CurAElidx).AYagi.Elem(curloc)
-        Eztemp.Edrv = 0
+        newelem = MyArray(CurAElidx).AYagi.Elem(curloc)
+        newelem.Edrv = 0
         If curloc > -1 Then
-            addelement(Eztemp, curloc)
+            addelement(newelem, curloc)
             markdirty(True)
             Call LoadItemsDirect()
         End If
@@ -59,25 +58,24 @@ Partial Friend Class Yagicad6
     ''' Inserts after the current row. Only when the current row is the last element does the new
     ''' one get a position beyond it. Otherwise it takes the current element's position.
     ''' </summary>
-    Private Sub ToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem1.Click
+    Private Sub addelemafter_Click(sender As Object, e As EventArgs) Handles addelemafter.Click
         Dim curloc As Int32
-        Dim Eztemp As Globals.AElement
+        Dim newelem As Globals.AElement
         Loading = True
         Try
             curloc = ElementsView.CurrentRow.Index
         Catch ex As Exception
             curloc = 0
         End Try
-        Eztemp = New Globals.AElement
-        Eztemp = MyArray(CurAElidx).AYagi.Elem(curloc)
-        Eztemp.Edrv = 0
+        newelem = MyArray(CurAElidx).AYagi.Elem(curloc)
+        newelem.Edrv = 0
         If (curloc + 1) = MyArray(CurAElidx).AYagi.Noel Then
             ' The spacing helper is given the new element's index and the frequency, and the
             ' result is added to the last position.
-            Eztemp.EPosn = MyArray(CurAElidx).AYagi.Elem(curloc).EPosn + getDL6WUspace(curloc + 1, MyArray(CurAElidx).AYagi.FREQ)
+            newelem.EPosn = MyArray(CurAElidx).AYagi.Elem(curloc).EPosn + getDL6WUspace(curloc + 1, MyArray(CurAElidx).AYagi.FREQ)
         End If
         If curloc > -1 Then
-            addelement(Eztemp, curloc + 1)
+            addelement(newelem, curloc + 1)
             markdirty(True)
             Call LoadItemsDirect()
         End If
@@ -368,7 +366,7 @@ Partial Friend Class Yagicad6
         End With
     End Sub
 
-    Public Sub Owait_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Owait.Click
+    Public Sub owamenu_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles owamenu.Click
         Dim OWAform As OWAform = New OWAform()
 
         OWAform.myfreq = MyArray(CurAElidx).AYagi.FREQ
@@ -428,16 +426,16 @@ Partial Friend Class Yagicad6
                     ' wavelengths. 299.7925 / FREQ is the wavelength in metres for FREQ in MHz.
                     ' For example, 0.5 at 144 MHz gives about 1.041. This value and P1/P2 are
                     ' written as computed, without ext2int.
-                    MyArray(CurAElidx).AYagi.Elem(e.RowIndex).ELength = CSng(DefLVal(newtype) * 299.7925 / MyArray(CurAElidx).AYagi.FREQ)
+                    MyArray(CurAElidx).AYagi.Elem(e.RowIndex).ELength = CSng(DefLVal(newtype) * SoL / MyArray(CurAElidx).AYagi.FREQ)
                     ' POpts gives how many parameters the type uses. Unused parameters are set to
                     ' 0.
                     Select Case POpts(newtype)
                         Case 1
-                            MyArray(CurAElidx).AYagi.Elem(e.RowIndex).P1 = CSng(POptVal(newtype, 1) * 299.7925 / MyArray(CurAElidx).AYagi.FREQ)
+                            MyArray(CurAElidx).AYagi.Elem(e.RowIndex).P1 = CSng(POptVal(newtype, 1) * SoL / MyArray(CurAElidx).AYagi.FREQ)
                             MyArray(CurAElidx).AYagi.Elem(e.RowIndex).P2 = 0
                         Case 2
-                            MyArray(CurAElidx).AYagi.Elem(e.RowIndex).P1 = CSng(POptVal(newtype, 1) * 299.7925 / MyArray(CurAElidx).AYagi.FREQ)
-                            MyArray(CurAElidx).AYagi.Elem(e.RowIndex).P2 = CSng(POptVal(newtype, 2) * 299.7925 / MyArray(CurAElidx).AYagi.FREQ)
+                            MyArray(CurAElidx).AYagi.Elem(e.RowIndex).P1 = CSng(POptVal(newtype, 1) * SoL / MyArray(CurAElidx).AYagi.FREQ)
+                            MyArray(CurAElidx).AYagi.Elem(e.RowIndex).P2 = CSng(POptVal(newtype, 2) * SoL / MyArray(CurAElidx).AYagi.FREQ)
                         Case Else
                             MyArray(CurAElidx).AYagi.Elem(e.RowIndex).P1 = 0
                             MyArray(CurAElidx).AYagi.Elem(e.RowIndex).P2 = 0
@@ -594,7 +592,7 @@ Partial Friend Class Yagicad6
     ''' dialogs open there. The culture separators are read before any grid edit can use the key
     ''' filter. The grid columns must exist before LoadItemsDirect addresses them by name.
     ''' </summary>
-    Private Sub Yagicad5_Load _
+    Private Sub Yagicad6_Load _
     (ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) _
     Handles MyBase.Load
         Dim vArg As String
@@ -748,7 +746,7 @@ Partial Friend Class Yagicad6
                 If .GAINDB <> 0 Then
                     toprint = toprint & "     Input Impedance = " & Format(.REALZ, "###0.0#") & " J " & Format(.IMAGZ, "####0.0#") & " Ohms" & vbCrLf
                     If MyOptions.gainopt = 0 Then
-                        toprint = toprint & "     Forward Gain = " & Format(.GAINDB - 2.15F, "#0.0") & " dBd" & vbCrLf
+                        toprint = toprint & "     Forward Gain = " & Format(.GAINDB - dBi2dBd, "#0.0") & " dBd" & vbCrLf
                     Else
                         toprint = toprint & "     Forward Gain = " & Format(.GAINDB, "#0.0") & " dBi" & vbCrLf
                     End If
@@ -831,7 +829,6 @@ Partial Friend Class Yagicad6
     Friend Sub LoadItemsDirect()
         Dim dimensions As String
         Dim matchtype As String
-        Dim i As Int32
 
         Loading = True
         With MyArray(CurAElidx).AYagi
@@ -861,7 +858,7 @@ Partial Friend Class Yagicad6
             ' and the label is left blank. dBd is dBi less 2.15, so 12.15 dBi shows as 10.0 dBd.
             If .GAINDB <> 0 Then
                 If MyOptions.gainopt = 0 Then
-                    Gainbox.Text = "Gain: " + Format(.GAINDB - 2.15F, "###0.0#") + " dBd " + "(cf " + Format((MyOptGain() - 2.15F), "###0.0#") + ")"
+                    Gainbox.Text = "Gain: " + Format(.GAINDB - dBi2dBd, "###0.0#") + " dBd " + "(cf " + Format((MyOptGain() - dBi2dBd), "###0.0#") + ")"
                 Else
                     Gainbox.Text = "Gain: " + Format(.GAINDB, "###0.0#") + " dBi " + "(cf " + Format(MyOptGain(), "###0.0#") + ")"
                 End If
@@ -979,9 +976,9 @@ Partial Friend Class Yagicad6
         Next
         ElementsView.Columns.Add(cESegs)
 
-        Dim FolddedSpace As New DataGridViewTextBoxColumn
-        FolddedSpace.Name = "FDSpace"
-        ElementsView.Columns.Add(FolddedSpace)
+        Dim FoldedSpace As New DataGridViewTextBoxColumn
+        FoldedSpace.Name = "FDSpace"
+        ElementsView.Columns.Add(FoldedSpace)
 
         Dim MultiNo As New DataGridViewTextBoxColumn
         MultiNo.Name = "MultiNo"
@@ -1173,7 +1170,7 @@ Partial Friend Class Yagicad6
         Call savefftab(filename)
     End Sub
 
-    Private Sub ToolStripMenuItem3_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem3.Click
+    Private Sub nectiemenu_Click(sender As Object, e As EventArgs) Handles nectiemenu.Click
         Dim progname As String
 
         ' NEC-TIE.exe is looked for in the program folder. A failure to start it is shown to the
@@ -1186,7 +1183,7 @@ Partial Friend Class Yagicad6
         End Try
     End Sub
 
-    Private Sub ToolStripMenuItem2_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem2.Click
+    Private Sub detailmenu_Click(sender As Object, e As EventArgs) Handles detailmenu.Click
         ' The default instance is disposed after closing, so the next open gets a fresh form.
         YagiDetails.ShowDialog()
         YagiDetails.Dispose()
@@ -1224,7 +1221,7 @@ Partial Friend Class Yagicad6
 
     End Sub
 
-    Private Sub ToolStripMenuItem4_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem4.Click
+    Private Sub elibmenu_Click(sender As Object, e As EventArgs) Handles elibmenu.Click
         ElViewer.ShowDialog()
     End Sub
 

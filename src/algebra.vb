@@ -10,7 +10,7 @@ Module algebra
     Public numsysvars As Integer = 0
     Public mydelims As String = " ," & vbTab
     Public scalefactor As Double = 1.0
-    Public FrefM As Double = 299.7925
+    Public FrefM As Double = SoL
     Public Class myexception
         Inherits System.Exception
         Friend Sub New(ByVal str As String)

@@ -968,18 +968,18 @@ Module genetics
     End Sub
     Public Function MMutate(ByVal BaseVal As Single, ByVal AFreq As Single, ByVal MinVal As Single, ByVal MaxVal As Single) As Single
         'Correctng the mutation value so it will be a bit bigger rather than limiting
-        Dim MyMyM As Single
+        Dim mutspan As Single
         ' 299.7925 / AFreq is the wavelength in metres when AFreq is in MHz, so the step is MutVar
         ' percent of half a wavelength. At 144 with MutVar 10 that is 2.082 * 10 / 200, about
         ' 0.104, and the draw below spans -0.104 to just under +0.104.
-        MyMyM = 299.7925 * MutVar / (200 * AFreq)
+        mutspan = SoL * MutVar / (200 * AFreq)
 
         Randomize()
 
         Dim temp As Single
         temp = Rnd()
         temp = 2 * temp - 1
-        temp = temp * MyMyM
+        temp = temp * mutspan
         temp = BaseVal + temp
         ' A draw outside MinVal..MaxVal is not clamped. The old value comes back unchanged, so a
         ' value hemmed in by its neighbours seldom moves.
@@ -1000,14 +1000,14 @@ Module genetics
     ''' </summary>
     Public Function MMutate(ByVal BaseVal As Single, ByVal AFreq As Single, ByVal MinVal As Single) As Single
         'Correctng the mutation value so it will be a bit bigger rather than limiting
-        Dim MyMyM As Single
-        MyMyM = 299.7925 * MutVar / (200 * AFreq)
+        Dim mutspan As Single
+        mutspan = SoL * MutVar / (200 * AFreq)
 
         Randomize()
         Dim temp As Single
         temp = Rnd()
         temp = 2 * temp - 1
-        temp = temp * MyMyM
+        temp = temp * mutspan
         temp = BaseVal + temp
         If temp >= MinVal Then
 
@@ -1022,8 +1022,8 @@ Module genetics
     ''' </summary>
     Public Function MMutate(ByVal BaseVal As Single, ByVal AFreq As Single) As Single
         'Correctng the mutation value so it will be a bit bigger rather than limiting
-        Dim MyMyM As Single
-        MyMyM = 299.7925 * MutVar / (200 * AFreq)
+        Dim mutspan As Single
+        mutspan = SoL * MutVar / (200 * AFreq)
         Dim temp As Single
 
         Randomize()
@@ -1032,7 +1032,7 @@ Module genetics
 
         temp = Rnd()
         temp = 2 * temp - 1
-        temp = temp * MyMyM
+        temp = temp * mutspan
         temp = BaseVal + temp
         MMutate = temp
 

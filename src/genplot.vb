@@ -89,7 +89,7 @@ Public Class genplot
                     ' Converts dBi to dBd by subtracting the 2.15 dB gain of a half-wave dipole,
                     ' e.g. 7.15 dBi shows as 5 dBd. The angle is MGPoint scaled by SSize, e.g.
                     ' point 18 at a step of 5 gives 90 degrees.
-                    s = "Gain Relative to Maximum Gain of " & Format(MaxGain - 2.15F, "#0.##") & "dBd" & " at " & Format(MGPoint * SSize, "##0.#") & " Degrees"
+                    s = "Gain Relative to Maximum Gain of " & Format(MaxGain - dBi2dBd, "#0.##") & "dBd" & " at " & Format(MGPoint * SSize, "##0.#") & " Degrees"
                 Else ' DBi
                     s = "Gain Relative to Maximum Gain of " & Format(MaxGain, "#0.##") & "dBi" & " at " & Format(MGPoint * SSize, "##0.#") & " Degrees"
                 End If
@@ -212,7 +212,7 @@ Public Class genplot
                 i = i + msize2d.Height + 1
 
                 If MyOptions.gainopt = 0 Then 'dbd by default
-                    s = "Gain Relative to Maximum Gain of " & Format(MaxGain - 2.15F, "#0.##") & "dBd" & " at " & Format(MGPoint * SSize, "##0.#") & " Degrees"
+                    s = "Gain Relative to Maximum Gain of " & Format(MaxGain - dBi2dBd, "#0.##") & "dBd" & " at " & Format(MGPoint * SSize, "##0.#") & " Degrees"
                 Else ' DBi
                     s = "Gain Relative to Maximum Gain of " & Format(MaxGain, "#0.##") & "dBi" & " at " & Format(MGPoint * SSize, "##0.#") & " Degrees"
                 End If
@@ -275,7 +275,7 @@ Public Class genplot
                 i = i + msize2d.Height + 1
 
                 If MyOptions.gainopt = 0 Then 'dbd by default
-                    s = "Gain Relative to Maximum Gain of " & Format(MaxGain - 2.15F, "#0.##") & "dBd" & " at " & Format(MGPoint * SSize, "##0.#") & " Degrees"
+                    s = "Gain Relative to Maximum Gain of " & Format(MaxGain - dBi2dBd, "#0.##") & "dBd" & " at " & Format(MGPoint * SSize, "##0.#") & " Degrees"
                 Else ' DBi
                     s = "Gain Relative to Maximum Gain of " & Format(MaxGain, "#0.##") & "dBi" & " at " & Format(MGPoint * SSize, "##0.#") & " Degrees"
                 End If

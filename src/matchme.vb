@@ -132,7 +132,7 @@ Public Class matchme
         With MyArray(CurAElidx).AYagi
             Dim t As String = .MATCHT
             Dim w As Double = 2 * Math.PI * .FREQ
-            Dim beta As Double = w / 299.7925
+            Dim beta As Double = w / SoL
             Dim ap As Double = If(Array.IndexOf({"GAMMA", "GAMMANOC", "TEE", "TEENOC", "OMEGA", "FOLDED"}, t) >= 0, .AP12, 1)
             Dim a As Double = ap * .REALZ, b As Double = ap * .IMAGZ
             Dim x As Double

@@ -23,7 +23,7 @@ Public Class MainWindowTests
     Public Sub AddAfterTheLastSpacesItOnAndDeleteKeepsTheDriven()
         Dim w = Opened()
         w.ElementsView.CurrentCell = w.ElementsView.Item(1, 2)
-        w.ToolStripMenuItem1.PerformClick()
+        w.addelemafter.PerformClick()
         Assert.Equal(4, Yagi.Noel)
         Assert.Equal(0.85F + getDL6WUspace(3, 144), Yagi.Elem(3).EPosn, 4)
         Assert.Equal(0, Yagi.Elem(3).Edrv)
