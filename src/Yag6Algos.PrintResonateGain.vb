@@ -130,54 +130,54 @@ Partial Module Yag6Algos
                     s = s & "      Arm Diameter  " & Format(.MDIAM, "0.0###") & "   Spacing  " & Format(.MSPACE, "0.0###") & vbCrLf
                     s = s & "      Arm Length  " & Format(.MLENGTH, "#0.0##") & "   Required Cap (pF) " & Format(.MCAP, "####0.0") & vbCrLf
                     ' ZREQ goes through CStr unformatted, so its decimals follow the stored value.
-                    s = s & "      Matching Impedance  " & CStr(.ZREQ) & vbCrLf
+                    s = s & "      Matching Impedance  " & .ZREQ & vbCrLf
 
                 Case "GAMMA"
                     s = s & "     Gamma Match Parameters   " & vbCrLf
 
                     s = s & "     Arm Diameter  " & Format(.MDIAM, "0.0###") & "   Spacing  " & Format(.MSPACE, "0.0###") & vbCrLf
                     s = s & "     Arm Length  " & Format(.MLENGTH, "#0.0##") & "   Required Cap (pF) " & Format(.MCAP, "####0.0") & vbCrLf
-                    s = s & "     Matching Impedance  " & CStr(.ZREQ) & vbCrLf
+                    s = s & "     Matching Impedance  " & .ZREQ & vbCrLf
 
                 Case "TEENOC"
                     s = s & "      TEE Match Parameters  (No C)  " & vbCrLf
                     s = s & "      Arm Diameter " & Format(.MDIAM, "0.0###") & "   Spacing  " & Format(.MSPACE, "0.0###") & vbCrLf
                     s = s & "      Arm Length  " & Format(.MLENGTH, "#0.0##") & vbCrLf
-                    s = s & "      Matching Impedance  " & CStr(.ZREQ) & vbCrLf
+                    s = s & "      Matching Impedance  " & .ZREQ & vbCrLf
 
                 Case "GAMMANOC"
                     s = s & "     Gamma Match Parameters (No C)  " & vbCrLf
                     s = s & "     Arm Diameter " & Format(.MDIAM, "0.0###") & "   Spacing   " & Format(.MSPACE, "0.0###") & vbCrLf
                     s = s & "     Arm Length  " & Format(.MLENGTH, "#0.0##") & vbCrLf
-                    s = s & "     Matching Impedance  " & CStr(.ZREQ) & vbCrLf
+                    s = s & "     Matching Impedance  " & .ZREQ & vbCrLf
 
                 Case "OMEGA"
                     s = s & "     Omega Match Parameters   " & vbCrLf
                     s = s & "     Arm Diameter " & Format(.MDIAM, "0.0###") & "   Spacing  " & Format(.MSPACE, "0.0###") & vbCrLf
                     s = s & "     Arm Length " & Format(.MLENGTH, "#0.0##") & "   Required Cap C1(pF) " & Format(.MCAP, "####0.0") & vbCrLf
-                    s = s & "     Required Cap C2(pF) " & Format(.MCAP2, "####0.0") & "  Matching Impedance  " & CStr(.ZREQ) & vbCrLf
+                    s = s & "     Required Cap C2(pF) " & Format(.MCAP2, "####0.0") & "  Matching Impedance  " & .ZREQ & vbCrLf
 
                 Case "IND"
                     s = s & "     L Match Parameters   " & vbCrLf
                     s = s & "     Required Inductance (uH) " & Format(.MCAP, "####0.0###") & vbCrLf
-                    s = s & "     Matching Impedance  " & CStr(.ZREQ) & vbCrLf
+                    s = s & "     Matching Impedance  " & .ZREQ & vbCrLf
 
                 Case "CAP"
                     s = s & "     C Match Parameters   " & vbCrLf
                     s = s & "     Required Capacitance (pF) " & Format(.MCAP, "####0.0###") & vbCrLf
-                    s = s & "     Matching Impedance  " & CStr(.ZREQ) & vbCrLf
+                    s = s & "     Matching Impedance  " & .ZREQ & vbCrLf
 
                 Case "FOLDED"
                     s = s & "     Folded Dipole Match Parameters   " & vbCrLf
                     s = s & "     Arm Diameter " & Format(.MDIAM, "0.0###") & "   Spacing  " & Format(.MSPACE, "0.0###") & vbCrLf
                     s = s & "     Required Cap  (pF) " & Format(.MCAP, "####0.0") & vbCrLf
-                    s = s & "     Matching Impedance  " & CStr(.ZREQ) & vbCrLf
+                    s = s & "     Matching Impedance  " & .ZREQ & vbCrLf
 
                 Case "HAIRPIN"
                     s = s & "     Hairpin Match Parameters   " & vbCrLf
                     s = s & "     Hairpin Rod Diameter " & Format(.MDIAM, "0.0###") & "ROD SPACING (M) " & Format(.MSPACE, "0.0###") & vbCrLf
                     s = s & "     Hairpin Length " & Format(.MLENGTH, "#0.0##") & vbCrLf
-                    s = s & "     Matching Impedance  " & CStr(.ZREQ) & vbCrLf
+                    s = s & "     Matching Impedance  " & .ZREQ & vbCrLf
 
             End Select
 
@@ -286,7 +286,7 @@ Partial Module Yag6Algos
 
 
         ' The default is shown with one to four decimals.
-        InputString = InputBox(sPrompt, sHeading, CSng(MyDefault).ToString("###0.0###"), -1, -1)
+        InputString = InputBox(sPrompt, sHeading, MyDefault.ToString("###0.0###"), -1, -1)
 
         ' Non-numeric input and Cancel (an empty string) both return -9999, so callers must test
         ' for that value.

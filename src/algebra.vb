@@ -374,7 +374,7 @@ Module algebra
                 ' Each partial result is stored as a system variable named "_S" plus the count
                 ' before the add, so names run _S0, _S1, and so on. They stay unique until
                 ' ClearSVar, and convnum later resolves the name back to its value.
-                Dim tr As String = "_S" & CStr(numsysvars)
+                Dim tr As String = "_S" & numsysvars
                 AddSVar(tr, myval)
                 ReplaceParams(parray, myidx, myidx + 1, tr)
                 myidx = FindIdx(parray, "cos")
@@ -387,7 +387,7 @@ Module algebra
         While myidx <> -1
             If myidx < PUBound(parray) Then
                 Dim myval As Double = Math.Sin(Deg2Rad(convnum(parray(myidx + 1))))
-                Dim tr As String = "_S" & CStr(numsysvars)
+                Dim tr As String = "_S" & numsysvars
                 AddSVar(tr, myval)
                 ReplaceParams(parray, myidx, myidx + 1, tr)
                 myidx = FindIdx(parray, "sin")
@@ -400,7 +400,7 @@ Module algebra
         While myidx <> -1
             If myidx < PUBound(parray) Then
                 Dim myval As Double = Math.Tan(Deg2Rad(convnum(parray(myidx + 1))))
-                Dim tr As String = "_S" & CStr(numsysvars)
+                Dim tr As String = "_S" & numsysvars
                 AddSVar(tr, myval)
                 ReplaceParams(parray, myidx, myidx + 1, tr)
                 myidx = FindIdx(parray, "tan")
@@ -413,7 +413,7 @@ Module algebra
         While myidx <> -1
             If myidx < PUBound(parray) Then
                 Dim myval As Double = Math.Sqrt(convnum(parray(myidx + 1)))
-                Dim tr As String = "_S" & CStr(numsysvars)
+                Dim tr As String = "_S" & numsysvars
                 AddSVar(tr, myval)
                 ReplaceParams(parray, myidx, myidx + 1, tr)
                 myidx = FindIdx(parray, "sqr")
@@ -427,7 +427,7 @@ Module algebra
             If myidx < PUBound(parray) Then
                 ' Math.Log is the natural logarithm; log10 has its own pass.
                 Dim myval As Double = Math.Log(convnum(parray(myidx + 1)))
-                Dim tr As String = "_S" & CStr(numsysvars)
+                Dim tr As String = "_S" & numsysvars
                 AddSVar(tr, myval)
                 ReplaceParams(parray, myidx, myidx + 1, tr)
                 myidx = FindIdx(parray, "log")
@@ -440,7 +440,7 @@ Module algebra
         While myidx <> -1
             If myidx < PUBound(parray) Then
                 Dim myval As Double = Math.Log10(convnum(parray(myidx + 1)))
-                Dim tr As String = "_S" & CStr(numsysvars)
+                Dim tr As String = "_S" & numsysvars
                 AddSVar(tr, myval)
                 ReplaceParams(parray, myidx, myidx + 1, tr)
                 myidx = FindIdx(parray, "log10")
@@ -454,7 +454,7 @@ Module algebra
             If myidx < PUBound(parray) Then
                 ' atn returns degrees, matching the degree inputs of cos, sin and tan.
                 Dim myval As Double = Rad2Deg(Math.Atan(convnum(parray(myidx + 1))))
-                Dim tr As String = "_S" & CStr(numsysvars)
+                Dim tr As String = "_S" & numsysvars
                 AddSVar(tr, myval)
                 ReplaceParams(parray, myidx, myidx + 1, tr)
                 myidx = FindIdx(parray, "atn")
@@ -467,7 +467,7 @@ Module algebra
         While myidx <> -1
             If myidx < PUBound(parray) Then
                 Dim myval As Double = Math.Exp(convnum(parray(myidx + 1)))
-                Dim tr As String = "_S" & CStr(numsysvars)
+                Dim tr As String = "_S" & numsysvars
                 AddSVar(tr, myval)
                 ReplaceParams(parray, myidx, myidx + 1, tr)
                 myidx = FindIdx(parray, "exp")
@@ -480,7 +480,7 @@ Module algebra
         While myidx <> -1
             If myidx < PUBound(parray) Then
                 Dim myval As Double = ASegs(convnum(parray(myidx + 1)))
-                Dim tr As String = "_S" & CStr(numsysvars)
+                Dim tr As String = "_S" & numsysvars
                 AddSVar(tr, myval)
                 ReplaceParams(parray, myidx, myidx + 1, tr)
                 myidx = FindIdx(parray, "asegs")
@@ -495,7 +495,7 @@ Module algebra
         While myidx <> -1
             If myidx > 0 And myidx < PUBound(parray) Then
                 Dim myval As Double = (convnum(parray(myidx - 1))) ^ (convnum(parray(myidx + 1)))
-                Dim tr As String = "_S" & CStr(numsysvars)
+                Dim tr As String = "_S" & numsysvars
                 AddSVar(tr, myval)
                 ReplaceParams(parray, myidx - 1, myidx + 1, tr)
                 myidx = FindIdx(parray, "^")
@@ -517,7 +517,7 @@ Module algebra
                 Else
                     myval = (convnum(parray(myidx - 1))) * (convnum(parray(myidx + 1)))
                 End If
-                Dim tr As String = "_S" & CStr(numsysvars)
+                Dim tr As String = "_S" & numsysvars
                 AddSVar(tr, myval)
                 ReplaceParams(parray, myidx - 1, myidx + 1, tr)
                 myidx = FindIdx(parray, "/", "*")
@@ -539,7 +539,7 @@ Module algebra
                     Else
                         myval = -convnum(parray(myidx + 1))
                     End If
-                    Dim tr As String = "_S" & CStr(numsysvars)
+                    Dim tr As String = "_S" & numsysvars
                     AddSVar(tr, myval)
                     ReplaceParams(parray, myidx, myidx + 1, tr)
                     myidx = FindIdx(parray, "+", "-")
@@ -553,7 +553,7 @@ Module algebra
                 Else
                     myval = (convnum(parray(myidx - 1))) - (convnum(parray(myidx + 1)))
                 End If
-                Dim tr As String = "_S" & CStr(numsysvars)
+                Dim tr As String = "_S" & numsysvars
                 AddSVar(tr, myval)
                 ReplaceParams(parray, myidx - 1, myidx + 1, tr)
                 myidx = FindIdx(parray, "+", "-")
