@@ -33,7 +33,7 @@ Partial Class OWAform
         Me.Result2 = New System.Windows.Forms.Label()
         Me.TimeToGo = New System.Windows.Forms.Label()
         Me.DoneBar = New System.Windows.Forms.ProgressBar()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.ConfigBut = New System.Windows.Forms.Button()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
         Me.Cancel_Button = New System.Windows.Forms.Button()
@@ -148,14 +148,14 @@ Partial Class OWAform
         Me.DoneBar.Size = New System.Drawing.Size(329, 23)
         Me.DoneBar.TabIndex = 17
         '
-        'Button1
+        'ConfigBut
         '
-        Me.Button1.Location = New System.Drawing.Point(134, 4)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(104, 23)
-        Me.Button1.TabIndex = 18
-        Me.Button1.Text = "Config G Opts.."
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.ConfigBut.Location = New System.Drawing.Point(134, 4)
+        Me.ConfigBut.Name = "ConfigBut"
+        Me.ConfigBut.Size = New System.Drawing.Size(104, 23)
+        Me.ConfigBut.TabIndex = 18
+        Me.ConfigBut.Text = "Config G Opts.."
+        Me.ConfigBut.UseVisualStyleBackColor = True
         '
         'GroupBox1
         '
@@ -356,7 +356,7 @@ Partial Class OWAform
         Me.Controls.Add(Me.GroupBox1)
         Me.Controls.Add(Me.FToTB1)
         Me.Controls.Add(Me.FFromTB1)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.ConfigBut)
         Me.Controls.Add(Me.DoneBar)
         Me.Controls.Add(Me.TimeToGo)
         Me.Controls.Add(Me.Result2)
@@ -391,7 +391,7 @@ Partial Class OWAform
     Friend WithEvents Result2 As System.Windows.Forms.Label
     Friend WithEvents TimeToGo As System.Windows.Forms.Label
     Friend WithEvents DoneBar As System.Windows.Forms.ProgressBar
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents ConfigBut As System.Windows.Forms.Button
     Friend WithEvents FFromTB1 As YagiCAD.NumTB
     Friend WithEvents FToTB1 As YagiCAD.NumTB
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox

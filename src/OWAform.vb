@@ -158,12 +158,12 @@ Public Class OWAform
 
     End Sub
 
-    Private Sub savbut_Click(sender As Object, e As EventArgs) Handles topten.Click
+    Private Sub topten_Click(sender As Object, e As EventArgs) Handles topten.Click
         genetics.SaveTopTen()
 
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub ConfigBut_Click(sender As Object, e As EventArgs) Handles ConfigBut.Click
         Dim GO As New GenOptions
 
         If GO.ShowDialog() = Windows.Forms.DialogResult.OK Then genetics.NewGenSave()

@@ -131,7 +131,7 @@
         Me.ViewMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.convmenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.ConvergenceToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.AutoGainTestToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.AverageGainToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.AverageGainLosslessToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.AntTemp = New System.Windows.Forms.ToolStripMenuItem()
         Me.detailmenu = New System.Windows.Forms.ToolStripMenuItem()
@@ -432,7 +432,7 @@
         '
         'convmenu
         '
-        Me.convmenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ConvergenceToolStripMenuItem, Me.AutoGainTestToolStripMenuItem, Me.AverageGainLosslessToolStripMenuItem})
+        Me.convmenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ConvergenceToolStripMenuItem, Me.AverageGainToolStripMenuItem, Me.AverageGainLosslessToolStripMenuItem})
         Me.convmenu.Name = "convmenu"
         Me.convmenu.Size = New System.Drawing.Size(188, 22)
         Me.convmenu.Text = "Model &Tests"
@@ -443,11 +443,11 @@
         Me.ConvergenceToolStripMenuItem.Size = New System.Drawing.Size(197, 22)
         Me.ConvergenceToolStripMenuItem.Text = "&Convergence"
         '
-        'AutoGainTestToolStripMenuItem
+        'AverageGainToolStripMenuItem
         '
-        Me.AutoGainTestToolStripMenuItem.Name = "AutoGainTestToolStripMenuItem"
-        Me.AutoGainTestToolStripMenuItem.Size = New System.Drawing.Size(197, 22)
-        Me.AutoGainTestToolStripMenuItem.Text = "&Average Gain "
+        Me.AverageGainToolStripMenuItem.Name = "AverageGainToolStripMenuItem"
+        Me.AverageGainToolStripMenuItem.Size = New System.Drawing.Size(197, 22)
+        Me.AverageGainToolStripMenuItem.Text = "&Average Gain "
         '
         'AverageGainLosslessToolStripMenuItem
         '
@@ -886,7 +886,7 @@
     Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
     Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
     Friend WithEvents ConvergenceToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents AutoGainTestToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AverageGainToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents freqtext As NumTB
     Friend WithEvents ExportNec2 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Export4Nec2 As System.Windows.Forms.ToolStripMenuItem

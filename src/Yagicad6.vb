@@ -377,7 +377,7 @@ Partial Friend Class Yagicad6
         convtest()
     End Sub
 
-    Private Sub AutoGainTestToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AutoGainTestToolStripMenuItem.Click
+    Private Sub AverageGainToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AverageGainToolStripMenuItem.Click
         Dim lossless As Boolean = False
         AGT(lossless)
     End Sub
