@@ -6,8 +6,8 @@
 Module EZfiles
     Public Sub SaveEZ(ByVal filename As String)
         Dim wires As WireArray = CreateWireArray(MyArray(CurAElidx).AYagi)
-        If wires.NumSegs > 200000 Then MsgBox("Max Segments exceeded, Maximum allowed = " & CInt(200000).ToString, MsgBoxStyle.Critical) : Exit Sub
-        If wires.NumLoads > 10000 Then MsgBox("Max Loads exceeded, Maximum allowed = " & CInt(10000).ToString, MsgBoxStyle.Critical) : Exit Sub
+        If wires.NumSegs > maxseg Then MsgBox("Max Segments exceeded, Maximum allowed = " & maxseg.ToString, MsgBoxStyle.Critical) : Exit Sub
+        If wires.NumLoads > 10000 Then MsgBox("Max Loads exceeded, Maximum allowed = " & (10000).ToString, MsgBoxStyle.Critical) : Exit Sub
         If filename = "" Then Exit Sub
         FileOpen(1, filename, OpenMode.Output)
         Printcr(1, "; EZNEC model description (Limited), plain text written by YagiCAD, not EZNEC's own file layout")

@@ -411,7 +411,7 @@ necex:
                     ' gainopt 0 selects dBd, so the dipole's 2.15 dB is subtracted from the dBi
                     ' value the engine reports.
                     If MyOptions.gainopt = 0 Then
-                        .G = .G - 2.15
+                        .G = .G - dBi2dBd
                     End If
                 End With
             Next

@@ -26,7 +26,7 @@ Partial Module Yag6Algos
             mystruct(myreg).vs = myseg
             ' Runs over the segment or load limits are stored as zeros. Those zeros are plotted
             ' and widen the vertical ranges.
-            If myyagi.TotNumSegs < 200000 And NumLoads(myyagi) < 10000 Then
+            If myyagi.TotNumSegs < maxseg And NumLoads(myyagi) < 10000 Then
                 nec2bcalc(myyagi)
                 If myoptions.gainopt = 0 Then
                     ' subtract 2.15 for dipole gain
@@ -223,8 +223,8 @@ Partial Module Yag6Algos
 
         ' The limits are checked before the file is opened, so nothing is written when either is
         ' exceeded. An empty file name writes nothing.
-        If wires.NumSegs > 200000 Then MsgBox("Max Segments exceeded, Maximum allowed = " & CInt(200000).ToString, MsgBoxStyle.Critical) : Exit Sub
-        If wires.NumLoads > 10000 Then MsgBox("Max Loads exceeded, Maximum allowed = " & CInt(10000).ToString, MsgBoxStyle.Critical) : Exit Sub
+        If wires.NumSegs > maxseg Then MsgBox("Max Segments exceeded, Maximum allowed = " & maxseg.ToString, MsgBoxStyle.Critical) : Exit Sub
+        If wires.NumLoads > 10000 Then MsgBox("Max Loads exceeded, Maximum allowed = " & (10000).ToString, MsgBoxStyle.Critical) : Exit Sub
         If efile <> "" Then
             FileOpen(1, efile, OpenMode.Output)
             myline = ";Exported from YagiCAD title " & Yagin.Title

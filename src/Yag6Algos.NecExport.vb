@@ -18,8 +18,8 @@ Partial Module Yag6Algos
 
         ' Limits are checked before the file is opened, so a rejected design leaves no partial
         ' file.
-        If NumSegs() > 200000 Then
-            MsgBox("Max Segments exceeded, Maximum allowed = " & (200000).ToString, MsgBoxStyle.Critical)
+        If NumSegs() > maxseg Then
+            MsgBox("Max Segments exceeded, Maximum allowed = " & maxseg.ToString, MsgBoxStyle.Critical)
             Return
         End If 'give up
         'check total loads
@@ -211,8 +211,8 @@ Partial Module Yag6Algos
         Dim EleID As Integer
         Dim X1s, Y1s, Z1s, X2s, Y2s, Z2s As String
 
-        If NumSegs() > 200000 Then
-            MsgBox("Max Segments exceeded, Maximum allowed = " & (200000).ToString, MsgBoxStyle.Critical)
+        If NumSegs() > maxseg Then
+            MsgBox("Max Segments exceeded, Maximum allowed = " & maxseg.ToString, MsgBoxStyle.Critical)
             Return
         End If 'give up
         'check total loads

@@ -108,7 +108,7 @@ Partial Module Yag6Algos
                 s = s & "     Input Impedance = " & Format(.REALZ, "###0.0#") & " J " & Format(.IMAGZ, "####0.0#") & " Ohms" & vbCrLf
                 If MyOptions.gainopt = 0 Then
                     ' dBd is dBi minus the 2.15 dB gain of a half-wave dipole.
-                    s = s & "     Forward Gain = " & Format(.GAINDB - 2.15, "#0.0") & " dBd" & vbCrLf
+                    s = s & "     Forward Gain = " & Format(.GAINDB - dBi2dBd, "#0.0") & " dBd" & vbCrLf
                 Else
                     s = s & "     Forward Gain = " & Format(.GAINDB, "#0.0") & " dBi" & vbCrLf
                 End If
